@@ -14,7 +14,7 @@ namespace Plugin_EDKTester
         public static string Applicationdata;
         public static System.Data.DataTable Vorlagendata_vollstaendig = new System.Data.DataTable();
         public static System.Data.DataTable Vorlagendata = new System.Data.DataTable();
-        public static string Paramdatei = "";
+        public static string Paramdatei = ApplicationPath() + "EDKTester.txt";
         /// <summary>
         /// Always ends in a backslash, so callers append bare file names.
         /// </summary>

@@ -33,6 +33,7 @@ namespace ARSDDE
             // Lower-cased so "True" or "TRUE" also enable logging; any other value turns it off.
             Debug = Properties.Settings.Default.Debug;
             Debug = Debug.ToLower();
+            ARS_Language = Properties.Settings.Default.ARS_Language;
             
             Debug_Print("Before Parse");
             cmd_ok = Parse_Commandline(args);
