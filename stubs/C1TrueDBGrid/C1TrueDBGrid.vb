@@ -1,0 +1,241 @@
+' Stand-in for ComponentOne's C1TrueDBGrid, which no registry serves: a plain DataGridView with only
+' the members that the suite's forms call. AfterInsert is raised when a row added through the grid
+' reaches its table, AfterUpdate when an edit of a row is committed; during both, Columns(name).Value
+' is that row's value.
+Namespace C1.Win.C1TrueDBGrid
+    Public Enum TabActionEnum
+        ColumnNavigation
+    End Enum
+
+    Public Class C1TrueDBGrid
+        Inherits DataGridView
+
+        Public Event AfterInsert As EventHandler
+        Public Event AfterUpdate As EventHandler
+
+        Private _dataMember As String = ""
+        Private _table As DataTable
+        Private _newRow As DataRow
+        Private _eventRow As DataRow
+
+        Public Property AllowSort As Boolean = True
+        Public Property AlternatingRows As Boolean
+        Public Property FetchRowStyles As Boolean
+        Public Property FilterBar As Boolean
+        Public Property GroupByCaption As String
+        Public Property ScrollTips As Boolean
+        Public Property PropBag As String
+        Public Property TabAction As TabActionEnum
+        Public ReadOnly Property Images As New List(Of Image)
+        Public ReadOnly Property PreviewInfo As New PreviewInfo
+        Public ReadOnly Property PrintInfo As New PrintInfo
+        Public ReadOnly Property Splits As New List(Of Split)
+
+        Public Sub New()
+            AllowUserToAddRows = False
+            Splits.Add(New Split(Me))
+        End Sub
+
+        Public Property AllowUpdate As Boolean
+            Get
+                Return Not [ReadOnly]
+            End Get
+            Set(value As Boolean)
+                [ReadOnly] = Not value
+            End Set
+        End Property
+
+        Public Property AllowAddNew As Boolean
+            Get
+                Return AllowUserToAddRows
+            End Get
+            Set(value As Boolean)
+                AllowUserToAddRows = value
+            End Set
+        End Property
+
+        Public Property RecordSelectorWidth As Integer
+            Get
+                Return RowHeadersWidth
+            End Get
+            Set(value As Integer)
+                RowHeadersWidth = value
+            End Set
+        End Property
+
+        Public Shadows Property DataSource As Object
+            Get
+                Return MyBase.DataSource
+            End Get
+            Set(value As Object)
+                MyBase.DataSource = value
+                Bind()
+            End Set
+        End Property
+
+        ' A table bound directly is its own member: only a DataSet passes the name on.
+        Public Shadows Property DataMember As String
+            Get
+                Return _dataMember
+            End Get
+            Set(value As String)
+                _dataMember = value
+                If TypeOf MyBase.DataSource Is DataSet Then MyBase.DataMember = value
+                Bind()
+            End Set
+        End Property
+
+        Public Shadows ReadOnly Property Columns(name As String) As C1DataColumn
+            Get
+                Return New C1DataColumn(Me, name)
+            End Get
+        End Property
+
+        Public Property Bookmark As Integer
+            Get
+                Return If(CurrentCell Is Nothing, -1, CurrentCell.RowIndex)
+            End Get
+            Set(value As Integer)
+                If value >= 0 AndAlso value < Rows.Count AndAlso ColumnCount > 0 Then
+                    CurrentCell = Rows(value).Cells(FirstDisplayedColumn())
+                End If
+            End Set
+        End Property
+
+        Public Function RowContaining(y As Integer) As Integer
+            Return HitTest(1, y).RowIndex
+        End Function
+
+        Public Function RowBookmark(row As Integer) As Integer
+            Return row
+        End Function
+
+        Private Function FirstDisplayedColumn() As Integer
+            Dim c = MyBase.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+            Return If(c Is Nothing, 0, c.Index)
+        End Function
+
+        Private Sub Bind()
+            Dim table As DataTable = TryCast(MyBase.DataSource, DataTable)
+            Dim ds As DataSet = TryCast(MyBase.DataSource, DataSet)
+            If ds IsNot Nothing AndAlso ds.Tables.Contains(_dataMember) Then table = ds.Tables(_dataMember)
+            If table Is _table Then Return
+            If _table IsNot Nothing Then
+                RemoveHandler _table.TableNewRow, AddressOf Table_NewRow
+                RemoveHandler _table.RowChanged, AddressOf Table_RowChanged
+            End If
+            _table = table
+            If _table IsNot Nothing Then
+                AddHandler _table.TableNewRow, AddressOf Table_NewRow
+                AddHandler _table.RowChanged, AddressOf Table_RowChanged
+            End If
+        End Sub
+
+        Private Sub Table_NewRow(sender As Object, e As DataTableNewRowEventArgs)
+            _newRow = e.Row
+        End Sub
+
+        Private Sub Table_RowChanged(sender As Object, e As DataRowChangeEventArgs)
+            If _eventRow IsNot Nothing Then Return
+            _eventRow = e.Row
+            Try
+                If e.Action = DataRowAction.Add AndAlso e.Row Is _newRow Then
+                    _newRow = Nothing
+                    RaiseEvent AfterInsert(Me, EventArgs.Empty)
+                ElseIf e.Action = DataRowAction.Change Then
+                    RaiseEvent AfterUpdate(Me, EventArgs.Empty)
+                End If
+            Finally
+                _eventRow = Nothing
+            End Try
+        End Sub
+
+        Friend Property Value(name As String) As Object
+            Get
+                If _eventRow IsNot Nothing Then Return _eventRow(name)
+                Dim row = TryCast(CurrentRow?.DataBoundItem, DataRowView)
+                Return If(row Is Nothing, CurrentRow?.Cells(name).Value, row(name))
+            End Get
+            Set(value As Object)
+                If _eventRow IsNot Nothing Then
+                    _eventRow(name) = value
+                Else
+                    CurrentRow.Cells(name).Value = value
+                End If
+            End Set
+        End Property
+    End Class
+
+    Public Class C1DataColumn
+        Private ReadOnly _grid As C1TrueDBGrid
+        Private ReadOnly _name As String
+
+        Friend Sub New(grid As C1TrueDBGrid, name As String)
+            _grid = grid
+            _name = name
+        End Sub
+
+        ' The column's value in the current row.
+        Public Property Value As Object
+            Get
+                Return _grid.Value(_name)
+            End Get
+            Set(value As Object)
+                _grid.Value(_name) = value
+            End Set
+        End Property
+    End Class
+
+    Public Class Split
+        Public ReadOnly Property DisplayColumns As DisplayColumnList
+
+        Friend Sub New(grid As C1TrueDBGrid)
+            DisplayColumns = New DisplayColumnList(grid)
+        End Sub
+    End Class
+
+    ' The grid's columns as they stand now.
+    Public Class DisplayColumnList
+        Private ReadOnly _grid As C1TrueDBGrid
+
+        Friend Sub New(grid As C1TrueDBGrid)
+            _grid = grid
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return _grid.ColumnCount
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(index As Integer) As C1DisplayColumn
+            Get
+                Return New C1DisplayColumn(_grid, index)
+            End Get
+        End Property
+    End Class
+
+    Public Class C1DisplayColumn
+        Private ReadOnly _grid As C1TrueDBGrid
+        Private ReadOnly _index As Integer
+
+        Friend Sub New(grid As C1TrueDBGrid, index As Integer)
+            _grid = grid
+            _index = index
+        End Sub
+
+        Public Sub AutoSize()
+            _grid.AutoResizeColumn(_index)
+        End Sub
+    End Class
+
+    Public Class PreviewInfo
+        Public Property Location As Point
+        Public Property Size As Size
+        Public Property ZoomFactor As Double
+    End Class
+
+    Public Class PrintInfo
+        Public Property PageSettings As System.Drawing.Printing.PageSettings
+    End Class
+End Namespace
