@@ -3,7 +3,7 @@ Imports System.Data.SqlClient
 
 Public Class DatabaseAccess
     ' Connect-Objekte
-    Private m_connectionstring As String
+    Private m_connectionstring As String = System.Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString
     Public Property Connectionstring As String
         Get
             Return m_connectionstring
@@ -13,7 +13,7 @@ Public Class DatabaseAccess
         End Set
     End Property
     ' Daten-Objekte
-    Public dsdaten As DataSet
+    Public dsdaten As New DataSet
     Public dadaten As SqlDataAdapter
     Private sql As String
     Public Sub Get_data()

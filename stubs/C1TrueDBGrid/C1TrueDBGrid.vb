@@ -115,6 +115,12 @@ Namespace C1.Win.C1TrueDBGrid
             Return If(c Is Nothing, 0, c.Index)
         End Function
 
+        ' A cell edit of a stored row is committed at once, so that Speichern finds it.
+        Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
+            MyBase.OnCellEndEdit(e)
+            If Not Rows(e.RowIndex).IsNewRow Then BindingContext(MyBase.DataSource, MyBase.DataMember).EndCurrentEdit()
+        End Sub
+
         Private Sub Bind()
             Dim table As DataTable = TryCast(MyBase.DataSource, DataTable)
             Dim ds As DataSet = TryCast(MyBase.DataSource, DataSet)

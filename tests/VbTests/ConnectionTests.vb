@@ -1,0 +1,58 @@
+Imports System.Data.SqlClient
+Imports Plugin_Connection
+
+Public Class ConnectionTests
+    Private Shared Function Db(sql As String) As Object
+        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
+            con.Open()
+            Return New SqlCommand(sql, con).ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Function Open() As Form1
+        Dim main As New Form With {.IsMdiContainer = True}
+        main.Show()
+        CType(New EdokaConnectionPlugin(), PluginContracts.IPlugin).Show("4711", "", main)
+        Pump()
+        Return CType(main.MdiChildren.Single(), Form1)
+    End Function
+
+    <Fact>
+    Public Sub RowsAddedAndEditedInTheGridAreSaved()
+        Db("delete from dbconnection_umleitung; insert into dbconnection_umleitung (quelle, ziel, mutierer, aktiv) values ('alt', 'ziel0', 1, true)")
+        Dim frm = Open()
+        Dim grid = frm.C1Daten
+        Assert.Equal(1, grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+
+        grid.CurrentCell = grid.Rows(0).Cells("ziel")
+        grid.BeginEdit(False)
+        grid.EditingControl.Text = "ziel1"
+        grid.EndEdit()
+        ' a new row, added as the grid adds it to its table
+        Dim rows = CType(frm.BindingContext(grid.DataSource), CurrencyManager)
+        rows.AddNew()
+        CType(rows.Current, DataRowView)("quelle") = "neu"
+        rows.EndCurrentEdit()
+
+        Dim shown = Dialogs.Answering(Sub() frm.SpeichernToolStripMenuItem.PerformClick())
+        Assert.Equal({"Änderungen wurden gespeichert"}, shown)
+        Assert.Equal("ziel1|4711|true", Db("select ziel || '|' || mutierer || '|' || (mutiert_am > now() - interval '1 minute') from dbconnection_umleitung where quelle = 'alt'"))
+        Assert.Equal("4711|true|true", Db("select mutierer || '|' || aktiv || '|' || (erstellt_am > now() - interval '1 minute' and mutiert_am = erstellt_am) from dbconnection_umleitung where quelle = 'neu'"))
+        frm.MdiParent.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedChangeShowsTheDatabasesMessage()
+        Db("delete from dbconnection_umleitung; insert into dbconnection_umleitung (quelle) values ('alt')")
+        Dim frm = Open()
+        Dim rows = CType(frm.BindingContext(frm.C1Daten.DataSource), CurrencyManager)
+        rows.AddNew()
+        CType(rows.Current, DataRowView)("quelle") = New String("x"c, 300)
+        rows.EndCurrentEdit()
+        Dim shown = Dialogs.Answering(Sub() frm.SpeichernToolStripMenuItem.PerformClick())
+        Assert.StartsWith("Felher: ", shown.Single())
+        Assert.Contains("character varying(255)", shown.Single())
+        Assert.Equal(1L, Db("select count(*) from dbconnection_umleitung"))
+        frm.MdiParent.Close()
+    End Sub
+End Class
