@@ -28,6 +28,23 @@ Public Class HostTests
     End Sub
 
     <Fact>
+    Public Sub WithoutUsersTheRightPasswordMakesTheCurrentUserAdministrator()
+        File.Delete(UsersFile)
+        Dim frm As New frmMain1
+        Dim ok As Boolean = True
+        Dim shown = Dialogs.Answering(Sub() ok = frm.check_user(), "falsch")
+        Assert.False(ok)
+        Assert.Contains(shown, Function(s) s.Contains("User-Datenbank ist nicht vorhanden"))
+        Assert.False(File.Exists(UsersFile))
+
+        Dialogs.Answering(Sub() ok = frm.check_user(), "<PASSWORD>")
+        Assert.False(ok)
+        Dim users As New DataSet
+        users.ReadXml(UsersFile)
+        Assert.Equal({Crypto.EncryptText(Environment.UserName, "<ENCRYPTION_KEY>"), "1", "0"}, users.Tables(0).Rows(0).ItemArray)
+    End Sub
+
+    <Fact>
     Public Sub UnlistedUserIsRefused()
         WriteUsers("someone")
         Dim frm As New frmMain1
