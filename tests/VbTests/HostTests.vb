@@ -53,33 +53,20 @@ Public Class HostTests
         Assert.False(ok)
         Assert.Contains(shown, Function(s) s.Contains("nicht berechtig"))
     End Sub
-End Class
-
-Public Class HostWindowTests
-    Private Shared ReadOnly UsersFile As String = Path.Combine(Application.StartupPath, "users.xml")
 
     <Fact>
     Public Sub BenutzerverwaltungSavesWhatTheNextStartReads()
-        Dim ds As New DataSet
-        ds.Tables.Add("Users")
-        ds.Tables(0).Columns.Add("TGNummer")
-        ds.Tables(0).Columns.Add("Rolle")
-        ds.Tables(0).Columns.Add("EDOKA_MA_Nr")
-        ds.Tables(0).Rows.Add(Crypto.EncryptText(Environment.UserName, "<ENCRYPTION_KEY>"), 1, 1)
-        ds.Tables(0).Rows.Add(Crypto.EncryptText("weg", "<ENCRYPTION_KEY>"), 0, 2)
-        ds.WriteXml(UsersFile)
-        Globals.Userdata = New DataSet
+        WriteUsers(Environment.UserName, "weg")
         Assert.True(New frmMain1().check_user())
 
         Dim frm As New frmBenutzer
         frm.Show()
-        Dim users = Globals.Userdata.Tables(0)
-        Assert.Same(users, frm.dgBenutzer.DataSource)
-        users.Rows(0)("EDOKA_MA_Nr") = 42
-        users.Rows(1).Delete()
-        users.Rows.Add("neu", 0, 7)
+        Dim grid = frm.dgBenutzer
+        Assert.Equal(Environment.UserName, grid.Rows(0).Cells("TGNummer").Value)
+        grid.Rows(0).Cells("EDOKA_MA_Nr").Value = 42
+        grid.Rows.RemoveAt(1)
+        grid.Rows.Add("neu", 0, 7)
         frm.SpeichernToolStripMenuItem.PerformClick()
-        Assert.Equal("neu", users.Rows(1)(0))
         frm.Close()
 
         Dim saved As New DataSet
@@ -98,14 +85,7 @@ Public Class HostWindowTests
         File.WriteAllText(Path.Combine(Application.StartupPath, "EDKTester.txt"), data & vbCrLf)
         File.WriteAllText(Path.Combine(data, "Params.txt"), "EXE-Datei:" & vbCrLf & "Partnernr:1234" & vbCrLf & "Berater:tg1" & vbCrLf)
         File.WriteAllText(Path.Combine(data, "edkdateien.txt"), "Vorlage;" & Path.Combine(data, "v.edk") & vbCrLf)
-        Dim ds As New DataSet
-        ds.Tables.Add("Users")
-        ds.Tables(0).Columns.Add("TGNummer")
-        ds.Tables(0).Columns.Add("Rolle")
-        ds.Tables(0).Columns.Add("EDOKA_MA_Nr")
-        ds.Tables(0).Rows.Add(Crypto.EncryptText(Environment.UserName, "<ENCRYPTION_KEY>"), 1, 1)
-        ds.WriteXml(UsersFile)
-        Globals.Userdata = New DataSet
+        WriteUsers(Environment.UserName)
 
         Dim main As New frmMain1
         main.Show()
