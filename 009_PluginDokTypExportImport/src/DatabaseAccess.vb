@@ -69,7 +69,7 @@ Public Class DatabaseAccess
     End Function
     Public Function CheckDokType(ByVal Dokumenttpynr As Integer) As String
         Try
-            dsDaten.Clear()
+            dsDaten.Tables.Clear() ' so that Tables(0) below is the table filled here
             Dim SQLWfl As New SqlClient.SqlCommand
             Dim cnWfl As New SqlClient.SqlConnection
 
@@ -101,7 +101,7 @@ Public Class DatabaseAccess
 
     Public Function ChceckDokType(ByVal Dokumentypbezeichnung As String) As String
         Try
-            dsDaten.Clear()
+            dsDaten.Tables.Clear() ' so that Tables(0) below is the table filled here
             Dim SQLWfl As New SqlClient.SqlCommand
             Dim cnWfl As New SqlClient.SqlConnection
 
