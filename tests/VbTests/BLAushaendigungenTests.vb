@@ -5,13 +5,6 @@ Imports NPOI.SS.UserModel
 Public Class BLAushaendigungenTests
     Private Shared ReadOnly ExportDir As String = "h:/tssettings"
 
-    Private Shared Sub Db(sql As String)
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Call New SqlCommand(sql, con).ExecuteNonQuery()
-        End Using
-    End Sub
-
     ' "Daten aufbereiten" as the user clicks it; the rows arrive from the program's background thread.
     Private Shared Function Aufbereiten() As BLAushaendigungen.Form1
         Dim frm As New BLAushaendigungen.Form1

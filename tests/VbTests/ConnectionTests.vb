@@ -2,19 +2,8 @@ Imports System.Data.SqlClient
 Imports Plugin_Connection
 
 Public Class ConnectionTests
-    Private Shared Function Db(sql As String) As Object
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Return New SqlCommand(sql, con).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function Open() As Form1
-        Dim main As New Form With {.IsMdiContainer = True}
-        main.Show()
-        CType(New EdokaConnectionPlugin(), PluginContracts.IPlugin).Show("4711", "", main)
-        Pump()
-        Return CType(main.MdiChildren.Single(), Form1)
+        Return CType(OpenInHost(New EdokaConnectionPlugin(), "4711"), Form1)
     End Function
 
     <Fact>

@@ -2,13 +2,6 @@ Imports System.Data.SqlClient
 Imports Plugin_Docm_Settings
 
 Public Class DocmSettingsTests
-    Private Shared Function Db(sql As String) As Object
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Return New SqlCommand(sql, con).ExecuteScalar()
-        End Using
-    End Function
-
     ' Type 90501 (with DOCM definition) has statuses 90501 and 90502; 90502 has one DOCM row.
     Private Shared Function Open() As FrmDocmSettings
         Db("delete from dokumentstatus_docm where dokumentstatusnr between 90501 and 90502;" &
@@ -21,11 +14,7 @@ Public Class DocmSettingsTests
            "insert into status_bezeichnung values (90501, 'Entwurf'), (90502, 'Freigegeben');" &
            "insert into dokumentstatus values (90502, 90501, 90502, 2, 1, 1), (90501, 90501, 90501, 1, 1, 1);" &
            "insert into dokumentstatus_docm (dokumentstatusnr, bezeichnung, wert, aktiv) values (90502, 'Vorlage', 'alt.docm', 1)")
-        Dim main As New Form With {.IsMdiContainer = True}
-        main.Show()
-        CType(New DocmSettingsPlugin(), PluginContracts.IPlugin).Show("4711", "", main)
-        Pump()
-        Dim frm = CType(main.MdiChildren.Single(), FrmDocmSettings)
+        Dim frm = CType(OpenInHost(New DocmSettingsPlugin(), "4711"), FrmDocmSettings)
         frm.lbDokumenttypen.SelectedValue = 90501
         Pump()
         frm.dgStatus.CurrentCell = frm.dgStatus.Rows(1).Cells("bezeichnung")

@@ -6,52 +6,16 @@ Imports Plugin_DokTypExportImport
 Public Class DokTypExportImportTests
     Private Shared ReadOnly Datei As String = Path.Combine(Path.GetTempPath(), "dokumenttyp.xml")
 
-    Private Shared Function Db(sql As String) As Object
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Return New SqlCommand(sql, con).ExecuteScalar()
-        End Using
-    End Function
-
-    ' Like Dialogs.Answering, but Mono's file dialog takes a closed window as Cancel: its accept
-    ' button is clicked, so that it answers with the file name preset in it.
-    Private Shared Function Answering(action As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList()
-                                   Dim text = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                   If text IsNot Nothing Then
-                                       seen.Add(CStr(text.GetValue(f)))
-                                       f.DialogResult = DialogResult.OK
-                                   ElseIf f.AcceptButton IsNot Nothing Then
-                                       f.AcceptButton.PerformClick()
-                                   End If
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            action()
-        Finally
-            t.Dispose()
-        End Try
-        Return seen
-    End Function
-
     ' Type 90901 in the list, the key of dokumenttyp at 90950; its export in Datei.
     Private Shared Function OpenAndExport() As frmImportExport
         Db("delete from dokumenttyp where dokumenttypnr between 90901 and 90999;" &
            "insert into dokumenttyp values (90901, 'zzDokTyp Export', 'Briefe', 1, '2024-01-02 03:04:05', null, 7);" &
            "update key_tabelle set keywert = 90950 where tabelle = 'dokumenttyp'")
         File.Delete(Datei)
-        Dim main As New Form With {.IsMdiContainer = True}
-        main.Show()
-        CType(New DocumentTypeImportPlugin(), PluginContracts.IPlugin).Show("4711", "", main)
-        Pump()
-        Dim frm = CType(main.MdiChildren.Single(), frmImportExport)
+        Dim frm = CType(OpenInHost(New DocumentTypeImportPlugin(), "4711"), frmImportExport)
         frm.lbDokumenttypen.SelectedValue = 90901
         frm.SaveFileDialog1.FileName = Datei
-        Dim shown = Answering(Sub() frm.ExportierenToolStripMenuItem.PerformClick())
+        Dim shown = Dialogs.Answering(Sub() frm.ExportierenToolStripMenuItem.PerformClick())
         Assert.Contains(shown, Function(s) s.StartsWith("Dokumenttyp 90901 zzDokTyp Export exportiert"))
         frm.OpenFileDialog1.FileName = Datei
         Return frm
@@ -66,7 +30,7 @@ Public Class DokTypExportImportTests
         Dim frm = OpenAndExport()
         Assert.Contains("90901 zzDokTyp Export", Listed(frm))
         Db("delete from dokumenttyp where dokumenttypnr = 90901")
-        Dim shown = Answering(Sub() frm.ImportierenToolStripMenuItem.PerformClick())
+        Dim shown = Dialogs.Answering(Sub() frm.ImportierenToolStripMenuItem.PerformClick())
         Assert.Contains("Dokumenttyp importiert: 90951 zzDokTyp Export", shown)
         Assert.Equal("zzDokTyp Export|Briefe|1|2024-01-02 03:04:05|7", Db("select bezeichnung || '|' || beschreibung || '|' || aktiv || '|' || erstellt_am || '|' || mutierer from dokumenttyp where dokumenttypnr = 90951"))
         Assert.Contains("90951 zzDokTyp Export", Listed(frm))
@@ -76,7 +40,7 @@ Public Class DokTypExportImportTests
     <Fact>
     Public Sub ATypeOfTheSameNameRefusesTheImport()
         Dim frm = OpenAndExport()
-        Dim shown = Answering(Sub() frm.ImportierenToolStripMenuItem.PerformClick())
+        Dim shown = Dialogs.Answering(Sub() frm.ImportierenToolStripMenuItem.PerformClick())
         Assert.Contains("Der Dokumenttyp ist bereits vorhanden: 90901 zzDokTyp Export", shown)
         Assert.Equal(1L, Db("select count(*) from dokumenttyp where bezeichnung = 'zzDokTyp Export'"))
         Assert.Equal(90950, Db("select keywert from key_tabelle where tabelle = 'dokumenttyp'"))

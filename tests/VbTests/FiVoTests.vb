@@ -7,25 +7,12 @@ Public Class FiVoTests
     ' h:\edoka\dokumente (second application row) under MONO_IOMAP=all.
     Private Shared ReadOnly Folder As String = Path.Combine("h:", "edoka", "dokumente")
 
-    Private Shared Function Db(sql As String, Optional inhalt As Byte() = Nothing) As Object
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Dim cmd As New SqlCommand(sql, con)
-            If inhalt IsNot Nothing Then cmd.Parameters.Add("@inhalt", SqlDbType.VarBinary, -1).Value = inhalt
-            Return cmd.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function Open() As frmData
         Db("delete from dokument where dokumentid like 'FIVO%'")
         Db("insert into dokument (dokumentid, mitarbeiternr, dokumentname, mutiert_am, dokument) values " &
            "('FIVO1', 3003, 'fivo1.docx', '2020-01-01', @inhalt), ('FIVO2', 3003, 'fivo2.docx', '2020-01-01', @inhalt), ('FIVO3', 9999, 'x.docx', null, null)", {1, 0, 2})
         Directory.CreateDirectory(Folder)
-        Dim main As New Form With {.IsMdiContainer = True}
-        main.Show()
-        CType(New EdokaPlugin(), PluginContracts.IPlugin).Show("3003", "", main)
-        Pump()
-        Return CType(main.MdiChildren.Single(), frmData)
+        Return CType(OpenInHost(New EdokaPlugin(), "3003"), frmData)
     End Function
 
     <Fact>

@@ -5,13 +5,6 @@ Public Class ScanSimTests
     ' k:\edoka\edkb02\status under MONO_IOMAP=all: folder "k:" under the working folder.
     Private Shared ReadOnly Status As String = Path.Combine("k:", "edoka", "edkb02", "status")
 
-    Private Shared Function Db(sql As String) As Object
-        Using con As New SqlConnection(Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString)
-            con.Open()
-            Return New SqlCommand(sql, con).ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Function Open() As EDOKA_ScanSim.Form1
         Dim frm As New EDOKA_ScanSim.Form1
         frm.Show()

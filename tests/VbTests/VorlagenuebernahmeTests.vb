@@ -4,13 +4,6 @@ Imports Plugin_Vorlagenuebernahme
 Public Class VorlagenuebernahmeTests
     Private Shared ReadOnly Conn As String = Configuration.ConfigurationManager.ConnectionStrings("EDOKA").ConnectionString
 
-    Private Shared Sub Db(sql As String)
-        Using con As New SqlConnection(Conn)
-            con.Open()
-            Call New SqlCommand(sql, con).ExecuteNonQuery()
-        End Using
-    End Sub
-
     Private Shared Sub Seed()
         Db("delete from vorlagenuebernahme_parameter where valuenr in (1, 2, 98, 99);" &
            "insert into vorlagenuebernahme_parameter values (1, 'h:\vorlagen');" &
