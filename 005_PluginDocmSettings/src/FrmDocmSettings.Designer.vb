@@ -28,7 +28,7 @@ Partial Class FrmDocmSettings
         Me.lblStatus = New System.Windows.Forms.Label()
         Me.dgStatus = New System.Windows.Forms.DataGridView()
         Me.lblDocm = New System.Windows.Forms.Label()
-        Me.dgDocm = New System.Windows.Forms.DataGridView()
+        Me.dgDocm = New C1.Win.C1TrueDBGrid.C1TrueDBGrid()
         Me.MenuStrip1.SuspendLayout()
         CType(Me.dgStatus, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.dgDocm, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -117,6 +117,7 @@ Partial Class FrmDocmSettings
         Me.dgDocm.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.dgDocm.AllowAddNew = True
         Me.dgDocm.Location = New System.Drawing.Point(275, 270)
         Me.dgDocm.Name = "dgDocm"
         Me.dgDocm.Size = New System.Drawing.Size(513, 271)
@@ -155,5 +156,5 @@ Partial Class FrmDocmSettings
     Friend WithEvents lblStatus As System.Windows.Forms.Label
     Friend WithEvents dgStatus As System.Windows.Forms.DataGridView
     Friend WithEvents lblDocm As System.Windows.Forms.Label
-    Friend WithEvents dgDocm As System.Windows.Forms.DataGridView
+    Friend WithEvents dgDocm As C1.Win.C1TrueDBGrid.C1TrueDBGrid
 End Class

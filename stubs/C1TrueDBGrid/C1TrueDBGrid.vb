@@ -117,9 +117,136 @@ Namespace C1.Win.C1TrueDBGrid
 
         ' A cell edit of a stored row is committed at once, so that Speichern finds it.
         Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
+            _jumping = Manager IsNot Nothing AndAlso e.RowIndex = NewRowIndex
             MyBase.OnCellEndEdit(e)
-            If Not Rows(e.RowIndex).IsNewRow Then BindingContext(MyBase.DataSource, MyBase.DataMember).EndCurrentEdit()
+            If Not Rows(e.RowIndex).IsNewRow AndAlso (_pending Is Nothing OrElse Rows(e.RowIndex).DataBoundItem IsNot _pending) Then
+                BindingContext(MyBase.DataSource, MyBase.DataMember).EndCurrentEdit()
+            End If
         End Sub
+
+        ' Mono 6.8's DataGridView turns the new row ("*") of a bound grid into an item of its list badly:
+        ' removing the placeholder row while the current cell sits on it cancels the new item again, so it
+        ' calls AddNew twice; EndEdit of the first cell then moves the current cell on to a fresh new row (a
+        ' second AddNew, or a crash when that one is cancelled); and committing an added DataRowView raises
+        ' ItemAdded a second time, which Mono answers with a surplus grid row. Here the item is added at the
+        ' first edit, the current cell stays in its row, and the item is committed (or, left unchanged,
+        ' cancelled) when the current cell leaves the row, the grid's rows then being rebuilt.
+        Private _addingColumn As Integer = -1 ' the column edited while the item is being added
+        Private _jumping As Boolean           ' EndEdit of the new row is about to move on to the next new row
+        Private _level As Integer             ' nesting of SetCurrentCellAddressCore
+        Private _pending As Object            ' the item added through the new row, not yet committed
+        Private _initial As Object()          ' its values when it was added
+
+        Private ReadOnly Property Manager As CurrencyManager
+            Get
+                If MyBase.DataSource Is Nothing OrElse BindingContext Is Nothing Then Return Nothing
+                Return TryCast(BindingContext(MyBase.DataSource, MyBase.DataMember), CurrencyManager)
+            End Get
+        End Property
+
+        Private ReadOnly Property OnPending As Boolean
+            Get
+                Return _pending IsNot Nothing AndAlso CurrentRow IsNot Nothing AndAlso CurrentRow.DataBoundItem Is _pending
+            End Get
+        End Property
+
+        ' Entering the new row adds nothing yet. Mono may have moved the current cell off it meanwhile (the
+        ' list position cannot follow it there); it is put back.
+        Protected Overrides Sub OnUserAddedRow(e As DataGridViewRowEventArgs)
+            If Manager Is Nothing Then
+                MyBase.OnUserAddedRow(e)
+            ElseIf CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex <> NewRowIndex Then
+                CurrentCell = Rows(NewRowIndex).Cells(CurrentCell.ColumnIndex)
+            End If
+        End Sub
+
+        ' The first edit in the new row adds the item, the current cell parked meanwhile so that removing
+        ' the placeholder row does not cancel it.
+        Public Overrides Function BeginEdit(selectAll As Boolean) As Boolean
+            If Manager IsNot Nothing AndAlso CurrentCell IsNot Nothing AndAlso CurrentCell.RowIndex = NewRowIndex AndAlso
+                    Not CurrentCell.IsInEditMode AndAlso Not CurrentCell.ReadOnly Then
+                _addingColumn = CurrentCell.ColumnIndex
+                CurrentCell = Nothing
+                Try
+                    MyBase.OnUserAddedRow(New DataGridViewRowEventArgs(Rows(NewRowIndex)))
+                Finally
+                    _addingColumn = -1
+                End Try
+                _pending = Manager.Current
+                _initial = PendingValues()
+                ClearSelection()
+                CurrentCell.Selected = True
+            End If
+            Return MyBase.BeginEdit(selectAll)
+        End Function
+
+        Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean,
+                                                              validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+            If _addingColumn >= 0 AndAlso rowIndex >= 0 Then columnIndex = _addingColumn
+            If _jumping Then
+                _jumping = False
+                If rowIndex = NewRowIndex Then Return False
+            End If
+            _level += 1
+            Try
+                If _level = 1 AndAlso rowIndex >= 0 AndAlso OnPending AndAlso rowIndex <> CurrentCell.RowIndex Then
+                    If IsCurrentCellInEditMode AndAlso Not EndEdit() Then Return False
+                    ClosePending(PendingChanged())
+                End If
+                Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+            Finally
+                _level -= 1
+            End Try
+        End Function
+
+        ' Enter in the first cell of the new row ends the edit first, so that it moves on as in other rows;
+        ' Escape there, or on the row out of edit mode, drops the item.
+        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+            If e.KeyCode = Keys.Enter AndAlso IsCurrentCellInEditMode AndAlso CurrentCellAddress.Y = NewRowIndex Then EndEdit()
+            If e.KeyCode = Keys.Escape AndAlso OnPending AndAlso (Not IsCurrentCellInEditMode OrElse CurrentCellAddress.Y = NewRowIndex) Then
+                Dim column = CurrentCell.ColumnIndex
+                If IsCurrentCellInEditMode Then EndEdit()
+                _level += 1
+                Try
+                    ClosePending(False)
+                Finally
+                    _level -= 1
+                End Try
+                CurrentCell = Rows(NewRowIndex).Cells(column)
+                Return True
+            End If
+            Return MyBase.ProcessDataGridViewKey(e)
+        End Function
+
+        Private Sub ClosePending(keep As Boolean)
+            _pending = Nothing
+            If keep Then
+                Manager.EndCurrentEdit()
+            Else
+                CurrentCell = Nothing
+                Manager.CancelCurrentEdit()
+            End If
+            Manager.Refresh()
+        End Sub
+
+        ' The pending item's values, an empty text counting as none (Mono stores "" for a cell left empty).
+        Private Function PendingValues() As Object()
+            Dim properties = Manager.GetItemProperties()
+            Dim result(properties.Count - 1) As Object
+            For i = 0 To result.Length - 1
+                Dim value = properties(i).GetValue(_pending)
+                result(i) = If(TypeOf value Is DBNull OrElse "".Equals(value), Nothing, value)
+            Next
+            Return result
+        End Function
+
+        Private Function PendingChanged() As Boolean
+            Dim current = PendingValues()
+            For i = 0 To current.Length - 1
+                If Not Object.Equals(current(i), _initial(i)) Then Return True
+            Next
+            Return False
+        End Function
 
         Private Sub Bind()
             Dim table As DataTable = TryCast(MyBase.DataSource, DataTable)
