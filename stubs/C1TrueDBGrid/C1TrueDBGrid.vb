@@ -119,9 +119,7 @@ Namespace C1.Win.C1TrueDBGrid
         Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
             _jumping = Manager IsNot Nothing AndAlso e.RowIndex = NewRowIndex
             MyBase.OnCellEndEdit(e)
-            If Not Rows(e.RowIndex).IsNewRow AndAlso (_pending Is Nothing OrElse Rows(e.RowIndex).DataBoundItem IsNot _pending) Then
-                BindingContext(MyBase.DataSource, MyBase.DataMember).EndCurrentEdit()
-            End If
+            If Not Rows(e.RowIndex).IsNewRow AndAlso Rows(e.RowIndex).DataBoundItem IsNot _pending Then Manager?.EndCurrentEdit()
         End Sub
 
         ' Mono 6.8's DataGridView turns the new row ("*") of a bound grid into an item of its list badly:
