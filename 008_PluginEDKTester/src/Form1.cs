@@ -12,9 +12,8 @@ namespace Plugin_EDKTester
     {
         private void Button1_Click(object sender, EventArgs e)
         {
+            OpenFileDialog1.FileName = "";
             OpenFileDialog1.ShowDialog();
-            // ShowDialog leaves FileName unchanged on cancel, so the preset value can end up
-            // copied into the text box.
             if (Operators.CompareString(OpenFileDialog1.FileName, "", false) != 0)
                 TextBox1.Text = OpenFileDialog1.FileName;
         }
@@ -53,9 +52,8 @@ namespace Plugin_EDKTester
             while (!Microsoft.VisualBasic.FileSystem.EOF(1))
             {
                 Microsoft.VisualBasic.FileSystem.Input(1, ref templine);
-                // Only the first colon-separated part is the key, so a value that contains a
-                // colon, such as a drive path, keeps only the text before its own colon.
-                string[] splittedline = templine.Split(Conversions.ToChar(":"));
+                // Only the first colon separates key and value, so a drive path stays whole.
+                string[] splittedline = templine.Split(new char[] { Conversions.ToChar(":") }, 2);
                 switch (splittedline[0])
                 {
                     case "EXE-Datei":

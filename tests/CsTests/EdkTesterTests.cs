@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using Plugin_EDKTester;
@@ -14,7 +15,7 @@ public class EdkTesterTests : IDisposable
     public EdkTesterTests()
     {
         Directory.CreateDirectory(data);
-        File.WriteAllText(Globals.Paramdatei, data + "\r\n");
+        File.WriteAllText(Globals.Paramdatei, data + "/\r\n");
         File.WriteAllText(Path.Combine(data, "edkdateien.txt"), "Kredit;" + Path.Combine(data, "kredit.edk") + "\r\n");
         File.WriteAllText(Path.Combine(data, "kredit.edk"), "<edk><PartnerNr>????????</PartnerNr><creatorTg>??????</creatorTg></edk>");
     }
@@ -45,7 +46,22 @@ public class EdkTesterTests : IDisposable
         Assert.Equal(expected, Output());
         var seen = Path.Combine(data, "seen");
         for (int i = 0; i < 50 && !File.Exists(seen); i++) Thread.Sleep(100);
-        Assert.EndsWith("tmpedk.edk\n", File.ReadAllText(seen));
+        Assert.Equal(Path.Combine(data, "tmpedk.edk") + "\n", File.ReadAllText(seen));
+        frm.Close();
+    }
+
+    [Fact]
+    public void ADrivePathStaysWholeAndCancellingTheExeDialogKeepsIt()
+    {
+        var frm = Open(@"EXE-Datei:C:\Programme\EDOKA\edoka.exe" + "\r\n");
+        Assert.Equal(@"C:\Programme\EDOKA\edoka.exe", frm.TextBox1.Text);
+        Assert.True(frm.RadioButton2.Checked);
+        var t = new System.Windows.Forms.Timer { Interval = 50 };
+        t.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.Close());
+        t.Start();
+        frm.Button1.PerformClick();
+        t.Dispose();
+        Assert.Equal(@"C:\Programme\EDOKA\edoka.exe", frm.TextBox1.Text);
         frm.Close();
     }
 
