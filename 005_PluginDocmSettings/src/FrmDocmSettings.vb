@@ -28,6 +28,8 @@ Public Class FrmDocmSettings
             lbDokumenttypen.ValueMember = "dokumenttypnr"
             lbDokumenttypen.DataSource = db.dsDaten.Tables("Dokumenttypen")
         End If
+        ' Mono's list may lose its selection when the table is refilled; the first type is selected then.
+        If lbDokumenttypen.SelectedIndex < 0 AndAlso lbDokumenttypen.Items.Count > 0 Then lbDokumenttypen.SelectedIndex = 0
         Show_Dokumentstatus()
     End Sub
 

@@ -44,6 +44,7 @@ Public Class Form1
             Dim f As New frmFortschritt
             f.Show()
             f.Refresh()
+            Application.DoEvents()
             Dim dt As New DataTable
             dt = Generic_Select()
             DokList.DataSource = Nothing

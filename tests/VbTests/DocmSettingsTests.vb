@@ -26,6 +26,12 @@ Public Class DocmSettingsTests
         Return String.Join(",", frm.lbDokumenttypen.Items.Cast(Of DataRowView).Select(Function(r) CStr(r("bezeichnung"))).Where(Function(s) s.StartsWith("zzDocm")))
     End Function
 
+    ' The selected type and the statuses shown for it.
+    Private Shared Function Shown(frm As FrmDocmSettings) As String
+        Dim typ = CType(frm.lbDokumenttypen.SelectedItem, DataRowView)
+        Return If(typ Is Nothing, "", CStr(typ("bezeichnung"))) & ":" & String.Join(",", frm.dgStatus.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("bezeichnung").Value)))
+    End Function
+
     <Fact>
     Public Sub DocmRowsOfAStatusAreEditedAndSaved()
         Dim frm = Open()
@@ -55,9 +61,14 @@ Public Class DocmSettingsTests
         Dim frm = Open()
         Assert.Equal("zzDocm Brief,zzDocm inaktiv", Types(frm))
         frm.rbMitDocm.Checked = True
+        Pump()
         Assert.Equal("zzDocm Brief", Types(frm))
+        Assert.Equal("zzDocm Brief:Entwurf,Freigegeben", Shown(frm))
         frm.rbAlle.Checked = True
+        Pump()
         Assert.Equal("zzDocm Brief,zzDocm inaktiv", Types(frm))
+        Dim first = CType(frm.lbDokumenttypen.Items(0), DataRowView)
+        Assert.Equal(CStr(first("bezeichnung")) & ":" & CStr(Db("select string_agg(b.bezeichnung, ',' order by s.statustyp, s.reihenfolge) from dokumentstatus s join status_bezeichnung b using (status_bezeichnungnr) where s.aktiv = 1 and s.dokumenttypnr = " & CStr(first("dokumenttypnr")))), Shown(frm))
         frm.MdiParent.Close()
     End Sub
 
