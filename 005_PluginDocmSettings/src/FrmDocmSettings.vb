@@ -91,8 +91,9 @@ Public Class FrmDocmSettings
     End Sub
 
     Private Sub Docm_ColumnChanged(sender As Object, e As DataColumnChangeEventArgs)
-        ' Every edit records change time and user; they reach the database with Speichern.
+        ' Every edit that changes a value records change time and user; they reach the database with Speichern.
         If e.Column.ColumnName = "mutiert_am" OrElse e.Column.ColumnName = "mutierer" Then Exit Sub
+        If e.Row.HasVersion(DataRowVersion.Current) AndAlso Object.Equals(e.Row(e.Column, DataRowVersion.Current), e.Row(e.Column, DataRowVersion.Proposed)) Then Exit Sub
         SetColumn(e.Row, "mutiert_am", Now)
         SetColumn(e.Row, "mutierer", Globals.Mitarbeiternr)
     End Sub

@@ -1,7 +1,7 @@
 ' Stand-in for ComponentOne's C1TrueDBGrid, which no registry serves: a plain DataGridView with only
 ' the members that the suite's forms call. AfterInsert is raised when a row added through the grid
-' reaches its table, AfterUpdate when an edit of a row is committed; during both, Columns(name).Value
-' is that row's value.
+' reaches its table, AfterUpdate when an edit that changes a row's values is committed; during both,
+' Columns(name).Value is that row's value.
 Namespace C1.Win.C1TrueDBGrid
     Public Enum TabActionEnum
         ColumnNavigation
@@ -17,6 +17,7 @@ Namespace C1.Win.C1TrueDBGrid
         Private _table As DataTable
         Private _newRow As DataRow
         Private _eventRow As DataRow
+        Private _unchanged As DataRow ' the row whose edit, being committed, changes none of its values
 
         Public Property AllowSort As Boolean = True
         Public Property AlternatingRows As Boolean
@@ -254,16 +255,33 @@ Namespace C1.Win.C1TrueDBGrid
             If _table IsNot Nothing Then
                 RemoveHandler _table.TableNewRow, AddressOf Table_NewRow
                 RemoveHandler _table.RowChanged, AddressOf Table_RowChanged
+                RemoveHandler _table.RowChanging, AddressOf Table_RowChanging
+                RemoveHandler _table.ColumnChanging, AddressOf Table_ColumnChanging
             End If
             _table = table
             If _table IsNot Nothing Then
                 AddHandler _table.TableNewRow, AddressOf Table_NewRow
                 AddHandler _table.RowChanged, AddressOf Table_RowChanged
+                AddHandler _table.RowChanging, AddressOf Table_RowChanging
+                AddHandler _table.ColumnChanging, AddressOf Table_ColumnChanging
             End If
         End Sub
 
         Private Sub Table_NewRow(sender As Object, e As DataTableNewRowEventArgs)
             _newRow = e.Row
+        End Sub
+
+        ' Mono's grid writes an empty cell that was entered and left as "": it stays empty (DBNull).
+        Private Sub Table_ColumnChanging(sender As Object, e As DataColumnChangeEventArgs)
+            If IsCurrentCellInEditMode AndAlso "".Equals(e.ProposedValue) AndAlso IsDBNull(e.Row(e.Column)) Then e.ProposedValue = DBNull.Value
+        End Sub
+
+        Private Sub Table_RowChanging(sender As Object, e As DataRowChangeEventArgs)
+            _unchanged = Nothing
+            If e.Action = DataRowAction.Change AndAlso e.Row.HasVersion(DataRowVersion.Current) AndAlso e.Row.HasVersion(DataRowVersion.Proposed) AndAlso
+                    e.Row.Table.Columns.Cast(Of DataColumn).All(Function(c) Object.Equals(e.Row(c, DataRowVersion.Current), e.Row(c, DataRowVersion.Proposed))) Then
+                _unchanged = e.Row
+            End If
         End Sub
 
         Private Sub Table_RowChanged(sender As Object, e As DataRowChangeEventArgs)
@@ -273,7 +291,7 @@ Namespace C1.Win.C1TrueDBGrid
                 If e.Action = DataRowAction.Add AndAlso e.Row Is _newRow Then
                     _newRow = Nothing
                     RaiseEvent AfterInsert(Me, EventArgs.Empty)
-                ElseIf e.Action = DataRowAction.Change Then
+                ElseIf e.Action = DataRowAction.Change AndAlso e.Row IsNot _unchanged Then
                     RaiseEvent AfterUpdate(Me, EventArgs.Empty)
                 End If
             Finally

@@ -8,12 +8,20 @@ Public Class ConnectionTests
 
     <Fact>
     Public Sub RowsAddedAndEditedInTheGridAreSaved()
-        Db("delete from dbconnection_umleitung; insert into dbconnection_umleitung (quelle, ziel, mutierer, aktiv) values ('alt', 'ziel0', 1, true)")
+        Db("delete from dbconnection_umleitung; insert into dbconnection_umleitung (quelle, ziel, mutierer, aktiv) values ('alt', 'ziel0', 1, true), ('still', null, 1, true)")
+        Db("update dbconnection_umleitung set mutiert_am = '2020-01-02' where quelle = 'still'")
         Dim frm = Open()
         Dim grid = frm.C1Daten
-        Assert.Equal(1, grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Assert.Equal(2, grid.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
+        Dim row = Function(quelle As String) grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) quelle.Equals(r.Cells("quelle").Value))
 
-        grid.CurrentCell = grid.Rows(0).Cells("ziel")
+        ' cells entered and left unchanged leave their row as it was
+        For Each column In {"quelle", "ziel"}
+            grid.CurrentCell = row("still").Cells(column)
+            grid.BeginEdit(False)
+            grid.EndEdit()
+        Next
+        grid.CurrentCell = row("alt").Cells("ziel")
         grid.BeginEdit(False)
         grid.EditingControl.Text = "ziel1"
         grid.EndEdit()
@@ -26,6 +34,7 @@ Public Class ConnectionTests
         Dim shown = Dialogs.Answering(Sub() frm.SpeichernToolStripMenuItem.PerformClick())
         Assert.Equal({"Änderungen wurden gespeichert"}, shown)
         Assert.Equal("ziel1|4711|true", Db("select ziel || '|' || mutierer || '|' || (mutiert_am > now() - interval '1 minute') from dbconnection_umleitung where quelle = 'alt'"))
+        Assert.Equal("1|2020-01-02 00:00:00|null", Db("select mutierer || '|' || mutiert_am || '|' || coalesce(ziel, 'null') from dbconnection_umleitung where quelle = 'still'"))
         Assert.Equal("4711|true|true", Db("select mutierer || '|' || aktiv || '|' || (erstellt_am > now() - interval '1 minute' and mutiert_am = erstellt_am) from dbconnection_umleitung where quelle = 'neu'"))
         frm.MdiParent.Close()
     End Sub

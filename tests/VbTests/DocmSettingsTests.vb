@@ -39,7 +39,11 @@ Public Class DocmSettingsTests
         Dim grid = frm.dgDocm
         Assert.Equal("alt.docm", grid.Rows(0).Cells("wert").Value)
 
+        ' a cell entered and left unchanged leaves its row as it was; a changed one stamps it
         grid.CurrentCell = grid.Rows(0).Cells("wert")
+        grid.BeginEdit(False)
+        grid.EndEdit()
+        Assert.IsType(Of DBNull)(CType(grid.Rows(0).DataBoundItem, DataRowView)("mutiert_am"))
         grid.BeginEdit(False)
         grid.EditingControl.Text = "neu.docm"
         grid.EndEdit()
