@@ -32,6 +32,11 @@ Public Class DocmSettingsTests
         Return If(typ Is Nothing, "", CStr(typ("bezeichnung"))) & ":" & String.Join(",", frm.dgStatus.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("bezeichnung").Value)))
     End Function
 
+    Private Shared Function FirstTypeAndItsStatuses(frm As FrmDocmSettings) As String
+        Dim first = CType(frm.lbDokumenttypen.Items(0), DataRowView)
+        Return CStr(first("bezeichnung")) & ":" & CStr(Db("select coalesce(string_agg(b.bezeichnung, ',' order by s.statustyp, s.reihenfolge), '') from dokumentstatus s join status_bezeichnung b using (status_bezeichnungnr) where s.aktiv = 1 and s.dokumenttypnr = " & CStr(first("dokumenttypnr"))))
+    End Function
+
     <Fact>
     Public Sub DocmRowsOfAStatusAreEditedAndSaved()
         Dim frm = Open()
@@ -67,12 +72,11 @@ Public Class DocmSettingsTests
         frm.rbMitDocm.Checked = True
         Pump()
         Assert.Equal("zzDocm Brief", Types(frm))
-        Assert.Equal("zzDocm Brief:Entwurf,Freigegeben", Shown(frm))
+        Assert.Equal(FirstTypeAndItsStatuses(frm), Shown(frm))
         frm.rbAlle.Checked = True
         Pump()
         Assert.Equal("zzDocm Brief,zzDocm inaktiv", Types(frm))
-        Dim first = CType(frm.lbDokumenttypen.Items(0), DataRowView)
-        Assert.Equal(CStr(first("bezeichnung")) & ":" & CStr(Db("select string_agg(b.bezeichnung, ',' order by s.statustyp, s.reihenfolge) from dokumentstatus s join status_bezeichnung b using (status_bezeichnungnr) where s.aktiv = 1 and s.dokumenttypnr = " & CStr(first("dokumenttypnr")))), Shown(frm))
+        Assert.Equal(FirstTypeAndItsStatuses(frm), Shown(frm))
         frm.MdiParent.Close()
     End Sub
 
