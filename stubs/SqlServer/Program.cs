@@ -5,8 +5,7 @@
 // One PostgreSQL connection per TDS connection, opened with the login's user,
 // password and database.
 //
-// Usage: SqlServer <listen-address> <port> [pg-host[:port]]   (default 127.0.0.1:5432)
-// Set SQLSTANDIN_TRACE=1 to log every statement received.
+// Usage: SqlServer <listen-address> <port>   (PostgreSQL at 127.0.0.1:5432)
 //
 // PROCEDURE CONVENTION
 //   Stored procedures are PL/pgSQL functions in schema dbo (lower-case names).
@@ -22,14 +21,13 @@
 //   parameters bound as Npgsql parameters.
 //
 // T-SQL rewriting (only what PostgreSQL lacks): [Name] -> "name" (lower case),
-// INSERT without INTO gets INTO, SET FMTONLY / SET NO_BROWSETABLE are handled here
+// SET FMTONLY / SET NO_BROWSETABLE are handled here
 // (FMTONLY ON: metadata only; NO_BROWSETABLE ON: key information via TABNAME/COLINFO
 // for SqlCommandBuilder). Nothing else is translated.
 using System.Data;
 using System.Globalization;
 using System.Net;
 using System.Net.Sockets;
-using System.Numerics;
 using System.Text;
 using System.Text.RegularExpressions;
 using Npgsql;
@@ -38,22 +36,15 @@ using StatementType = Npgsql.StatementType;
 
 static class Program
 {
-    public static string PgHost = "127.0.0.1";
-    public static int PgPort = 5432;
-    public static readonly bool Trace = Environment.GetEnvironmentVariable("SQLSTANDIN_TRACE") == "1";
+    public const string PgHost = "127.0.0.1";
+    public const int PgPort = 5432;
 
     static void Main(string[] args)
     {
         if (args.Length < 2)
         {
-            Console.Error.WriteLine("usage: SqlServer <listen-address> <port> [pg-host[:port]]");
+            Console.Error.WriteLine("usage: SqlServer <listen-address> <port>");
             Environment.Exit(2);
-        }
-        if (args.Length > 2)
-        {
-            var hp = args[2].Split(':');
-            PgHost = hp[0];
-            if (hp.Length > 1) PgPort = int.Parse(hp[1]);
         }
         Encoding.RegisterProvider(CodePagesEncodingProvider.Instance);
         var listener = new TcpListener(IPAddress.Parse(args[0]), int.Parse(args[1]));
@@ -72,22 +63,10 @@ static class Program
 // TDS data types used here.
 static class T
 {
-    public const byte Guid = 0x24, IntN = 0x26, DateN = 0x28, TimeN = 0x29, DateTime2N = 0x2A, DateTimeOffsetN = 0x2B,
-        BitN = 0x68, DecimalN = 0x6A, NumericN = 0x6C, FltN = 0x6D, MoneyN = 0x6E, DateTimeN = 0x6F,
-        Image = 0x22, Text = 0x23, NText = 0x63,
-        BigVarBinary = 0xA5, BigVarChar = 0xA7, BigBinary = 0xAD, BigChar = 0xAF, NVarChar = 0xE7, NChar = 0xEF;
+    public const byte IntN = 0x26, BitN = 0x68, DateTimeN = 0x6F, BigVarBinary = 0xA5, BigVarChar = 0xA7, NVarChar = 0xE7;
 
-    // fixed-length types: (type, length, nullable equivalent)
-    public static readonly Dictionary<byte, (int Len, byte NType)> Fixed = new()
-    {
-        [0x30] = (1, IntN), [0x32] = (1, BitN), [0x34] = (2, IntN), [0x38] = (4, IntN), [0x7F] = (8, IntN),
-        [0x3B] = (4, FltN), [0x3E] = (8, FltN), [0x3A] = (4, DateTimeN), [0x3D] = (8, DateTimeN),
-        [0x3C] = (8, MoneyN), [0x7A] = (4, MoneyN),
-    };
-
-    public static bool IsUShortLen(byte t) => t is BigVarBinary or BigVarChar or BigBinary or BigChar or NVarChar or NChar;
-    public static bool IsChar(byte t) => t is BigVarChar or BigChar or NVarChar or NChar or Text or NText;
-    public static bool IsUnicode(byte t) => t is NVarChar or NChar or NText;
+    public static bool IsUShortLen(byte t) => t is BigVarBinary or BigVarChar or NVarChar;
+    public static bool IsChar(byte t) => t is BigVarChar or NVarChar;
 }
 
 // Type of a column, parameter or return value.
@@ -95,16 +74,14 @@ sealed class Col
 {
     public string Name = "";
     public byte Type;
-    public int Len;               // INTN/FLTN/...: bytes; (N)VARCHAR/VARBINARY: max bytes, 0xFFFF = (max), PLP
-    public byte Prec, Scale;
+    public int Len;               // INTN/BITN/DATETIMN: bytes; (N)VARCHAR/VARBINARY: max bytes, 0xFFFF = (max), PLP
     public ushort Flags = 0x0009; // nullable, updatability unknown
     public int Table;             // browse mode: 1-based index into TABNAME, 0 = expression
     public bool Key;
     public string BaseName;
     public bool Plp => Len == 0xFFFF && T.IsUShortLen(Type);
 
-    public static Col For(byte type, int len, byte prec = 0, byte scale = 0) =>
-        new() { Type = type, Len = len, Prec = prec, Scale = scale };
+    public static Col For(byte type, int len) => new() { Type = type, Len = len };
 
     // Mapping of a .NET value type (as Npgsql returns it) to a TDS type.
     public static Col ForClr(Type t)
@@ -114,10 +91,7 @@ sealed class Col
         if (t == typeof(long)) return For(T.IntN, 8);
         if (t == typeof(byte)) return For(T.IntN, 1);
         if (t == typeof(bool)) return For(T.BitN, 1);
-        if (t == typeof(float)) return For(T.FltN, 4);
-        if (t == typeof(double) || t == typeof(decimal)) return For(T.FltN, 8);
-        if (t == typeof(DateTime) || t == typeof(DateTimeOffset) || t == typeof(DateOnly)) return For(T.DateTimeN, 8);
-        if (t == typeof(Guid)) return For(T.Guid, 16);
+        if (t == typeof(DateTime)) return For(T.DateTimeN, 8);
         if (t == typeof(byte[])) return For(T.BigVarBinary, 0xFFFF);
         return For(T.NVarChar, 0xFFFF);
     }
@@ -166,7 +140,6 @@ sealed class Rd
     public ulong U64() { ulong v = BitConverter.ToUInt64(b, P); P += 8; return v; }
     public byte[] Bytes(int n) { var r = new byte[n]; Array.Copy(b, P, r, 0, n); P += n; return r; }
     public string Uni(int chars) { var s = Encoding.Unicode.GetString(b, P, chars * 2); P += chars * 2; return s; }
-    public ulong UInt(int n) { ulong v = 0; for (int i = 0; i < n; i++) v |= (ulong)b[P + i] << (8 * i); P += n; return v; }
 }
 
 sealed class RpcParam
@@ -323,7 +296,6 @@ sealed class Session
             int b = pw[i] ^ 0xA5;
             pw[i] = (byte)((b << 4 | b >> 4) & 0xFF);
         }
-        if (database == "") database = user;
         pgConnString = new NpgsqlConnectionStringBuilder
         {
             Host = Program.PgHost, Port = Program.PgPort, Username = user, Password = Encoding.Unicode.GetString(pw),
@@ -379,7 +351,6 @@ sealed class Session
     {
         int p = SkipAllHeaders(d);
         string sql = Encoding.Unicode.GetString(d, p, d.Length - p);
-        if (Program.Trace) Program.Log("batch: " + sql);
         sql = StripOptions(sql, out var after);
         if (sql.Trim().Trim(';').Trim().Length > 0) RunSql(Translate(sql), null, w, false, null);
         foreach (var a in after) SetOption(a);
@@ -434,8 +405,6 @@ sealed class Session
             Done(w, 0xFE, 0x02, 0, 0);
             return;
         }
-        if (Program.Trace)
-            Program.Log($"rpc {proc}: " + string.Join(", ", ps.Select(p => $"{p.Name}{(p.Output ? " out" : "")} 0x{p.Type.Type:X2}/{p.Type.Len}={(p.Value is string s && s.Length > 200 ? s[..200] + "..." : p.Value ?? "NULL")}")));
         string bare = Regex.Replace(proc, @"[\[\]""]", "");
         bare = bare[(bare.LastIndexOf('.') + 1)..].ToLowerInvariant();
         bool ok;
@@ -506,13 +475,8 @@ sealed class Session
             var t = p.Type;
             var col = t.Type switch
             {
-                T.IntN or T.BitN or T.FltN or T.Guid => Col.For(t.Type, Math.Abs(t.Len)),
-                T.DecimalN or T.NumericN => Col.For(T.DecimalN, 17, t.Prec, t.Scale),
                 T.DateTimeN => Col.For(T.DateTimeN, 8),
-                T.NVarChar or T.NChar => Col.For(T.NVarChar, t.Len),
-                T.BigVarChar or T.BigChar => Col.For(T.BigVarChar, t.Len),
-                T.BigVarBinary or T.BigBinary => Col.For(T.BigVarBinary, t.Len),
-                _ => Col.ForClr(v?.GetType() ?? typeof(string)),
+                _ => Col.For(t.Type, t.Len),
             };
             w.U8(0xAC);
             w.U16(i);
@@ -531,76 +495,62 @@ sealed class Session
     // receives the first row of the first result set.
     bool RunSql(string sql, List<NpgsqlParameter> ps, Tok w, bool inProc, Dictionary<string, object> firstRow)
     {
-        if (Program.Trace) Program.Log("pg: " + (sql.Length > 500 ? sql[..500] + "..." : sql));
         byte doneTok = inProc ? (byte)0xFF : (byte)0xFD;
-        w.Flush();
-        long start = w.Mem.Length;
-        for (int attempt = 0; ; attempt++)
+        long rowStart = -1;
+        try
         {
-            long rowStart = -1;
-            try
+            EnsurePg();
+            using var cmd = new NpgsqlCommand(sql, pg);
+            if (ps != null) foreach (var p in ps) cmd.Parameters.Add(p);
+            var behavior = CommandBehavior.Default;
+            if (fmtOnly) behavior |= CommandBehavior.SchemaOnly;
+            if (browse) behavior |= CommandBehavior.KeyInfo;
+            using var rd = cmd.ExecuteReader(behavior);
+            bool firstSet = true;
+            do
             {
-                EnsurePg();
-                using var cmd = new NpgsqlCommand(sql, pg);
-                if (ps != null) foreach (var p in ps) cmd.Parameters.Add(p);
-                var behavior = CommandBehavior.Default;
-                if (fmtOnly) behavior |= CommandBehavior.SchemaOnly;
-                if (browse) behavior |= CommandBehavior.KeyInfo;
-                using var rd = cmd.ExecuteReader(behavior);
-                bool firstSet = true;
-                do
-                {
-                    if (rd.FieldCount == 0) continue;
-                    var cols = Describe(rd);
-                    WriteColMetadata(w, cols);
-                    long n = 0;
-                    if (!fmtOnly)
-                        while (rd.Read())
-                        {
-                            w.Flush();
-                            rowStart = w.Mem.Length;
-                            w.U8(0xD1);
-                            for (int i = 0; i < cols.Count; i++)
-                            {
-                                object v = rd.IsDBNull(i) ? null : rd.GetValue(i);
-                                if (firstSet && n == 0) firstRow?.TryAdd(cols[i].Name, v);
-                                WriteValue(w, cols[i], v);
-                            }
-                            rowStart = -1;
-                            n++;
-                        }
-                    Done(w, doneTok, 0x11, 0xC1, n); // MORE | COUNT, SELECT
-                    firstSet = false;
-                } while (rd.NextResult());
-#pragma warning disable CS0618 // NpgsqlDataReader.Statements: per-statement counts of a multi-statement command
-                foreach (var st in rd.Statements)
-                {
-                    int curCmd = st.StatementType switch
+                if (rd.FieldCount == 0) continue;
+                var cols = Describe(rd);
+                WriteColMetadata(w, cols);
+                long n = 0;
+                if (!fmtOnly)
+                    while (rd.Read())
                     {
-                        StatementType.Insert => 0xC3, StatementType.Delete => 0xC4,
-                        StatementType.Update or StatementType.Merge => 0xC5, _ => 0,
-                    };
-                    if (curCmd != 0) Done(w, doneTok, 0x11, curCmd, (long)st.Rows);
-                }
+                        w.Flush();
+                        rowStart = w.Mem.Length;
+                        w.U8(0xD1);
+                        for (int i = 0; i < cols.Count; i++)
+                        {
+                            object v = rd.IsDBNull(i) ? null : rd.GetValue(i);
+                            if (firstSet && n == 0) firstRow?.TryAdd(cols[i].Name, v);
+                            WriteValue(w, cols[i], v);
+                        }
+                        rowStart = -1;
+                        n++;
+                    }
+                Done(w, doneTok, 0x11, 0xC1, n); // MORE | COUNT, SELECT
+                firstSet = false;
+            } while (rd.NextResult());
+#pragma warning disable CS0618 // NpgsqlDataReader.Statements: per-statement counts of a multi-statement command
+            foreach (var st in rd.Statements)
+            {
+                int curCmd = st.StatementType switch
+                {
+                    StatementType.Insert => 0xC3, StatementType.Delete => 0xC4,
+                    StatementType.Update or StatementType.Merge => 0xC5, _ => 0,
+                };
+                if (curCmd != 0) Done(w, doneTok, 0x11, curCmd, (long)st.Rows);
+            }
 #pragma warning restore CS0618
-                return true;
-            }
-            catch (PostgresException ex) when (ex.SqlState == "42P18" && attempt == 0 && ps != null
-                                               && ps.Any(p => p.NpgsqlDbType == NpgsqlDbType.Unknown))
-            {
-                // "could not determine data type of parameter": send the strings as text instead
-                foreach (var p in ps.Where(p => p.NpgsqlDbType == NpgsqlDbType.Unknown)) p.NpgsqlDbType = NpgsqlDbType.Text;
-                w.Truncate(start);
-            }
-            catch (Exception ex)
-            {
-                if (rowStart >= 0) w.Truncate(rowStart);
-                if (ex is not PostgresException) Program.Log("error: " + ex.Message);
-                else if (Program.Trace) Program.Log("pg error: " + ex.Message);
-                Error(w, PgMessage(ex));
-                Done(w, doneTok, 0x03, 0, 0); // MORE | ERROR
-                return false;
-            }
+            return true;
+        }
+        catch (Exception ex)
+        {
+            if (rowStart >= 0) w.Truncate(rowStart);
+            if (ex is not PostgresException) Program.Log("error: " + ex.Message);
+            Error(w, PgMessage(ex));
+            Done(w, doneTok, 0x03, 0, 0); // MORE | ERROR
+            return false;
         }
     }
 
@@ -623,9 +573,6 @@ sealed class Session
                 c = m.Success && int.Parse(m.Groups[2].Value) <= 4000
                     ? Col.For(T.NVarChar, int.Parse(m.Groups[2].Value) * 2) : Col.For(T.NVarChar, 0xFFFF);
             }
-            else if (type == typeof(decimal) && (m = Regex.Match(dn, @"^numeric\((\d+),\s*(\d+)\)$")).Success
-                     && int.Parse(m.Groups[1].Value) <= 38)
-                c = Col.For(T.DecimalN, 17, byte.Parse(m.Groups[1].Value), byte.Parse(m.Groups[2].Value));
             else c = Col.ForClr(type);
             c.Name = rd.GetName(i);
             if (c.Name == "?column?") c.Name = "";
@@ -699,10 +646,9 @@ sealed class Session
         w.U8(c.Type);
         switch (c.Type)
         {
-            case T.DecimalN or T.NumericN: w.U8(17); w.U8(c.Prec); w.U8(c.Scale); break;
             case T.NVarChar or T.BigVarChar: w.U16(c.Len); w.Bytes(Collation); break;
             case T.BigVarBinary: w.U16(c.Len); break;
-            default: w.U8(c.Len); break; // INTN, BITN, FLTN, DATETIMN, GUID
+            default: w.U8(c.Len); break; // INTN, BITN, DATETIMN
         }
     }
 
@@ -726,33 +672,16 @@ sealed class Session
                 w.U8(1);
                 w.U8(Convert.ToBoolean(v, CultureInfo.InvariantCulture) ? 1 : 0);
                 break;
-            case T.FltN:
-                double dbl = Convert.ToDouble(v, CultureInfo.InvariantCulture);
-                w.U8(c.Len);
-                if (c.Len == 4) w.Write((float)dbl); else w.Write(dbl);
-                break;
             case T.DateTimeN:
                 var dt = v switch
                 {
                     DateTime d when d.Kind == DateTimeKind.Utc => d.ToLocalTime(),
-                    DateTimeOffset o => o.LocalDateTime,
-                    DateOnly o => o.ToDateTime(TimeOnly.MinValue),
                     _ => Convert.ToDateTime(v, CultureInfo.InvariantCulture),
                 };
                 int days = (dt.Date - Epoch1900).Days;
                 long t300 = (long)Math.Round((dt - dt.Date).Ticks * 300.0 / TimeSpan.TicksPerSecond);
                 if (t300 >= 300L * 86400) { days++; t300 = 0; }
                 w.U8(8); w.I32(days); w.U32((uint)t300);
-                break;
-            case T.DecimalN or T.NumericN:
-                decimal m = Math.Round(Convert.ToDecimal(v, CultureInfo.InvariantCulture), c.Scale, MidpointRounding.AwayFromZero);
-                var mag = BigInteger.Parse(Math.Abs(m).ToString("F" + c.Scale, CultureInfo.InvariantCulture).Replace(".", ""),
-                    CultureInfo.InvariantCulture).ToByteArray();
-                w.U8(17); w.U8(m < 0 ? 0 : 1);
-                for (int k = 0; k < 16; k++) w.U8(k < mag.Length ? mag[k] : 0);
-                break;
-            case T.Guid:
-                w.U8(16); w.Bytes(v is Guid g ? g.ToByteArray() : Guid.Parse(v.ToString()!).ToByteArray());
                 break;
             default:
                 byte[] b = c.Type switch
@@ -803,23 +732,14 @@ sealed class Session
     static Col ReadTypeInfo(Rd r)
     {
         byte t = r.U8();
-        if (T.Fixed.TryGetValue(t, out var f)) return Col.For(f.NType, -f.Len); // negative: no length byte in value
         switch (t)
         {
-            case T.IntN or T.BitN or T.FltN or T.DateTimeN or T.Guid or T.MoneyN: return Col.For(t, r.U8());
-            case T.DecimalN or T.NumericN: return Col.For(t, r.U8(), r.U8(), r.U8());
-            case T.DateN: return Col.For(t, 0);
-            case T.TimeN or T.DateTime2N: return Col.For(t, 0, 0, r.U8());
-            case T.BigVarBinary or T.BigBinary: return Col.For(t, r.U16());
-            case T.BigVarChar or T.BigChar or T.NVarChar or T.NChar:
+            case T.IntN or T.BitN or T.DateTimeN: return Col.For(t, r.U8());
+            case T.BigVarBinary: return Col.For(t, r.U16());
+            case T.BigVarChar or T.NVarChar:
                 var c = Col.For(t, r.U16());
                 r.Bytes(5);
                 return c;
-            case T.Image: return Col.For(t, (int)r.U32());
-            case T.Text or T.NText:
-                var tc = Col.For(t, (int)r.U32());
-                r.Bytes(5);
-                return tc;
             default: throw new NotSupportedException($"parameter data type 0x{t:X2} is not supported by the SQL Server stand-in");
         }
     }
@@ -841,45 +761,24 @@ sealed class Session
             if (n == 0xFFFF) return null;
             raw = r.Bytes(n);
         }
-        else if (c.Type is T.Text or T.NText or T.Image)
-        {
-            uint n = r.U32();
-            if (n == 0xFFFFFFFF) return null;
-            raw = r.Bytes((int)n);
-        }
         else
         {
-            int n = c.Len < 0 ? -c.Len : r.U8();
+            int n = r.U8();
             if (n == 0) return null;
             var v = new Rd(r.Bytes(n));
             switch (c.Type)
             {
                 case T.IntN: return n switch { 1 => (short)v.U8(), 2 => (short)v.U16(), 4 => (int)v.U32(), _ => (long)v.U64() };
                 case T.BitN: return v.U8() != 0;
-                case T.FltN: return n == 4 ? BitConverter.ToSingle(v.Bytes(4)) : BitConverter.ToDouble(v.Bytes(8));
-                case T.MoneyN:
-                    return n == 4 ? (int)v.U32() / 10000m : (((long)(int)v.U32() << 32) | v.U32()) / 10000m;
                 case T.DateTimeN:
                     if (n == 4) return Epoch1900.AddDays(v.U16()).AddMinutes(v.U16());
                     int days = (int)v.U32();
                     return Epoch1900.AddDays(days).AddTicks((long)Math.Round(v.U32() * (TimeSpan.TicksPerSecond / 300.0)));
-                case T.DecimalN or T.NumericN:
-                    bool positive = v.U8() == 1;
-                    var mag = new BigInteger(v.Bytes(n - 1), isUnsigned: true);
-                    decimal dec = (decimal)mag / (decimal)BigInteger.Pow(10, c.Scale);
-                    return positive ? dec : -dec;
-                case T.Guid: return new Guid(v.Bytes(16));
-                case T.DateN: return DateTime.MinValue.AddDays(v.UInt(3));
-                case T.TimeN or T.DateTime2N:
-                    int tl = c.Type == T.TimeN ? n : n - 3;
-                    long ticks = (long)v.UInt(tl) * (long)Math.Pow(10, 7 - c.Scale);
-                    if (c.Type == T.TimeN) return new TimeSpan(ticks);
-                    return DateTime.MinValue.AddDays(v.UInt(3)).AddTicks(ticks);
             }
             throw new NotSupportedException($"parameter data type 0x{c.Type:X2} is not supported by the SQL Server stand-in");
         }
         if (!T.IsChar(c.Type)) return raw;
-        return T.IsUnicode(c.Type) ? Encoding.Unicode.GetString(raw) : Ansi.GetString(raw);
+        return c.Type == T.NVarChar ? Encoding.Unicode.GetString(raw) : Ansi.GetString(raw);
     }
 
     static NpgsqlParameter ToNpgsql(string name, RpcParam p)
@@ -889,13 +788,9 @@ sealed class Session
         np.NpgsqlDbType = t.Type switch
         {
             _ when T.IsChar(t.Type) => NpgsqlDbType.Unknown, // let PostgreSQL infer, as SQL Server converts implicitly
-            T.IntN => t.Len is 8 or -8 ? NpgsqlDbType.Bigint : t.Len is 4 or -4 ? NpgsqlDbType.Integer : NpgsqlDbType.Smallint,
+            T.IntN => t.Len is 8 ? NpgsqlDbType.Bigint : t.Len is 4 ? NpgsqlDbType.Integer : NpgsqlDbType.Smallint,
             T.BitN => NpgsqlDbType.Boolean,
-            T.FltN => t.Len is 4 or -4 ? NpgsqlDbType.Real : NpgsqlDbType.Double,
-            T.DecimalN or T.NumericN or T.MoneyN => NpgsqlDbType.Numeric,
-            T.DateTimeN or T.DateTime2N or T.DateN => NpgsqlDbType.Timestamp,
-            T.TimeN => NpgsqlDbType.Time,
-            T.Guid => NpgsqlDbType.Uuid,
+            T.DateTimeN => NpgsqlDbType.Timestamp,
             _ => NpgsqlDbType.Bytea,
         };
         return np;
@@ -903,12 +798,10 @@ sealed class Session
 
     // ---- T-SQL rewriting -----------------------------------------------------------
 
-    // [Name] -> "name", INSERT without INTO -> INSERT INTO; string literals, quoted
-    // identifiers and comments are left alone.
+    // [Name] -> "name"; string literals, quoted identifiers and comments are left alone.
     static string Translate(string s)
     {
-        var sb = new StringBuilder(s.Length + 16);
-        static bool IdChar(char ch) => char.IsLetterOrDigit(ch) || ch is '_' or '@' or '#' or '$';
+        var sb = new StringBuilder(s.Length);
         int i = 0;
         while (i < s.Length)
         {
@@ -934,17 +827,6 @@ sealed class Session
             {
                 sb.Append('"').Append(s[(i + 1)..j].ToLowerInvariant().Replace("\"", "\"\"")).Append('"');
                 i = j + 1;
-                continue;
-            }
-            else if (IdChar(c) && (i == 0 || !IdChar(s[i - 1])))
-            {
-                j = i;
-                while (j < s.Length && IdChar(s[j])) j++;
-                sb.Append(s, i, j - i);
-                if (s[i..j].Equals("insert", StringComparison.OrdinalIgnoreCase)
-                    && !Regex.IsMatch(s[j..], @"^\s+into\b", RegexOptions.IgnoreCase))
-                    sb.Append(" into");
-                i = j;
                 continue;
             }
             else j = i + 1;
