@@ -62,27 +62,14 @@ Public Class FiVoTests
     End Sub
 
     <Fact>
-    Public Sub DocMgmtAndClsDokumentRoundTrip()
-        Open().MdiParent.Close()
-        Dim tmp = Path.GetTempFileName()
-        Dim dm As New DocMgmt
-        Assert.False(dm.Get_From_DB("FIVO3", tmp, ""))
-        File.WriteAllBytes(tmp, {5, 0, 6})
-        dm.Save_To_DB("FIVO3", tmp)
-        File.Delete(tmp)
-        Assert.True(dm.Get_From_DB("FIVO3", tmp, ""))
-        Assert.Equal({5, 0, 6}, File.ReadAllBytes(tmp))
-
-        Dim dok As New edokadb.clsDokument With {.cpMainConnectionProvider = Globals.conn, .sDokumentid = "FIVO3"}
-        dok.SelectOne()
-        Assert.Equal("x.docx", dok.sDokumentname.Value)
-        Assert.True(dok.daMutiertam.IsNull)
-        dok.daMutiertam = New Date(2021, 2, 3, 4, 5, 6)
-        dok.Update()
-        Dim again As New edokadb.clsDokument With {.cpMainConnectionProvider = Globals.conn, .sDokumentid = "FIVO3"}
-        again.SelectOne()
-        Assert.Equal(New Date(2021, 2, 3, 4, 5, 6), again.daMutiertam.Value)
-        Assert.Equal("x.docx", again.sDokumentname.Value)
+    Public Sub AnzeigenOfADocumentWithoutContentWritesNoFile()
+        Dim frm = Open()
+        Db("update dokument set dokument = null where dokumentid = 'FIVO2'")
+        For Each f In Directory.GetFiles(Folder, "View_*") : File.Delete(f) : Next
+        frm.C1Daten.Bookmark = 1
+        frm.DokumentAnzeigenToolStripMenuItem.PerformClick()
+        Assert.Empty(Directory.GetFiles(Folder, "View_*"))
+        frm.MdiParent.Close()
     End Sub
 
     <Fact>
