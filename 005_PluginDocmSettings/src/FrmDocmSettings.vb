@@ -28,9 +28,13 @@ Public Class FrmDocmSettings
             lbDokumenttypen.ValueMember = "dokumenttypnr"
             lbDokumenttypen.DataSource = db.dsDaten.Tables("Dokumenttypen")
         End If
-        ' Mono's list may lose its selection when the table is refilled; the first type is selected then.
-        If lbDokumenttypen.SelectedIndex < 0 AndAlso lbDokumenttypen.Items.Count > 0 Then lbDokumenttypen.SelectedIndex = 0
-        Show_Dokumentstatus()
+        ' Mono's list may lose its selection when the table is refilled; the first type is selected then,
+        ' which shows its statuses through SelectedIndexChanged.
+        If lbDokumenttypen.SelectedIndex < 0 AndAlso lbDokumenttypen.Items.Count > 0 Then
+            lbDokumenttypen.SelectedIndex = 0
+        Else
+            Show_Dokumentstatus()
+        End If
     End Sub
 
     Private Sub lbDokumenttypen_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbDokumenttypen.SelectedIndexChanged
