@@ -416,12 +416,15 @@ Public Class WordLib
         dokinfo.cpMainConnectionProvider = Globals.conn
 
         Globals.conn.OpenConnection()
-        dokinfo.sDokumentid = DokumentID
-        dokinfo.SelectOne()
-        dokinfo.daMutiertam = Now
-        dokinfo.Update()
-        dokinfo.Dispose()
-        Globals.conn.CloseConnection(True)
+        Try
+            dokinfo.sDokumentid = DokumentID
+            dokinfo.SelectOne()
+            dokinfo.daMutiertam = Now
+            dokinfo.Update()
+        Finally
+            dokinfo.Dispose()
+            Globals.conn.CloseConnection(True)
+        End Try
 
         Errormessage = "156"
 
@@ -497,6 +500,7 @@ Public Class WordLib
                 Insert.ExecuteNonQuery()
             Catch ex As Exception
                 Dim Result As MsgBoxResult = MsgBox(ex.Message)
+                Insert.Connection.Close()
                 Throw New Exception("Restore Coldindex::" & Insert.CommandText & "::Error occured." & ex.Message, ex)
             Finally
 

@@ -23,7 +23,9 @@ Public Class DatabaseAccess
             sql = "Select * from DBConnection_Umleitung"
             dadaten = New SqlDataAdapter(sql, Connectionstring)
             dadaten.Fill(dsdaten, "dbconn")
-        Catch : End Try
+        Catch ex As Exception
+            MsgBox("Felher: " & ex.Message)
+        End Try
     End Sub
     Public Sub Update_Daten()
         Dim cb As SqlCommandBuilder

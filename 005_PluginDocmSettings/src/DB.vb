@@ -19,7 +19,8 @@ Public Class DB
             dadaten = New SqlDataAdapter(sql, sConnectionstring)
 
             dadaten.Fill(dsDaten, "Dokumenttypen")
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -32,7 +33,8 @@ Public Class DB
             dadaten = New SqlDataAdapter(sql, sConnectionstring)
 
             dadaten.Fill(dsDaten, "Dokumenttypen")
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -7,8 +7,8 @@ Public Class Form1
         Me.Close()
     End Sub
     ''' <summary>
-    ''' Runs the check procedure and returns its rows; on failure the message is shown and Nothing
-    ''' is returned.
+    ''' Runs the check procedure and returns its rows; on failure the message is shown and the
+    ''' table is returned empty.
     ''' </summary>
     Private Function Generic_Select() As DataTable
 
@@ -31,6 +31,7 @@ Public Class Form1
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            Generic_Select = result
 
         Finally
             sqlCom.Dispose()
@@ -41,16 +42,21 @@ Public Class Form1
     Private Sub Get_Data()
 
         Try
-            Dim f As New frmFortschritt
-            f.Show()
-            f.Refresh()
-            Application.DoEvents()
+            Dim f As frmFortschritt = Nothing
+            ' This runs on a background thread; the windows and the grid belong to the UI thread.
+            Me.Invoke(New MethodInvoker(Sub()
+                                            f = New frmFortschritt
+                                            f.Show()
+                                            f.Refresh()
+                                        End Sub))
             Dim dt As New DataTable
             dt = Generic_Select()
-            DokList.DataSource = Nothing
-            DokList.DataSource = dt
-            DokList.DataMember = dt.TableName
-            f.Close()
+            Me.Invoke(New MethodInvoker(Sub()
+                                            DokList.DataSource = Nothing
+                                            DokList.DataSource = dt
+                                            DokList.DataMember = dt.TableName
+                                            f.Close()
+                                        End Sub))
         Catch ex As Exception
             MsgBox(ex.Message)
         Finally

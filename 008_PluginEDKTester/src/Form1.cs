@@ -13,6 +13,7 @@ namespace Plugin_EDKTester
         private void Button1_Click(object sender, EventArgs e)
         {
             OpenFileDialog1.FileName = "";
+            OpenFileDialog1.Filter = "Exe-Dateien (*.exe)|*.exe|Alle Dateien (*.*)|*.*";
             OpenFileDialog1.ShowDialog();
             if (Operators.CompareString(OpenFileDialog1.FileName, "", false) != 0)
                 TextBox1.Text = OpenFileDialog1.FileName;
@@ -90,9 +91,11 @@ namespace Plugin_EDKTester
             while (!Microsoft.VisualBasic.FileSystem.EOF(1))
             {
                 Microsoft.VisualBasic.FileSystem.Input(1, ref templine);
-                // Each line is "name;path". A line without a semicolon throws, so ListBox1 and
-                // ListBox2 must stay index-aligned.
+                // Each line is "name;path"; a line without a semicolon is skipped, so ListBox1 and
+                // ListBox2 stay index-aligned.
                 string[] strsplitted = templine.Split(Conversions.ToChar(";"));
+                if (strsplitted.Length < 2)
+                    continue;
                 ListBox1.Items.Add(strsplitted[0]);
                 ListBox2.Items.Add(strsplitted[1]);
             }
@@ -111,7 +114,16 @@ namespace Plugin_EDKTester
 
         private void Button2_Click(object sender, EventArgs e)
         {
-            Replace_Text();
+            try
+            {
+                Replace_Text();
+            }
+            catch (Exception ex)
+            {
+                // No template chosen and no EDK file typed, or the file cannot be read.
+                Interaction.MsgBox(ex.Message);
+                return;
+            }
             var p = new System.Diagnostics.Process();
             // The standard version runs the .edk file by association; the test version gets the
             // file as a command-line argument.

@@ -133,7 +133,7 @@ Public Class DatabaseAccess
     End Function
     Public Function get_data(ByVal sql As String)
         Try
-            dsDaten.Clear()
+            dsDaten.Tables.Clear() ' so that Tables(0) below is the table filled here
             Dim SQLWfl As New SqlClient.SqlCommand
             Dim cnWfl As New SqlClient.SqlConnection
 
@@ -168,6 +168,7 @@ Public Class DatabaseAccess
             Dim sqlDbUpdate As System.Data.SqlClient.SqlCommandBuilder = New SqlClient.SqlCommandBuilder(dadaten)
             dadaten.Update(dsDaten, dsDaten.Tables(0).TableName)
         Catch ex As Exception
+            MsgBox(ex.Message)
 
         End Try
 

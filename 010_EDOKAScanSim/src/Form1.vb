@@ -22,26 +22,29 @@ Partial Public Class Form1
     End Sub
     Private Sub set_ausgangsarchivierung(ByVal f As String)
         Dim zeile As String
-        ' File numbers 1 and 2 are also used by set_ausgangsarchivierungbl, so both must be closed
-        ' before the next call.
+        ' File numbers 1 and 2 are also used by set_ausgangsarchivierungbl, so both are closed
+        ' before the next call, also when a record cannot be read.
         FileOpen(1, f, OpenMode.Input)
         FileOpen(2, Me.get_path(f) & "\edkneu.sta", OpenMode.Output)
-        While Not EOF(1)
-            Input(1, zeile)
-            ' The match is exact and case-sensitive. The document number is in the field read
-            ' right after this marker.
-            If zeile = "GROUP_FIELD_NAME:NRDOC00" Then
+        Try
+            While Not EOF(1)
                 Input(1, zeile)
-                ' This drops the first 18 characters, so a 26-character field keeps its last 8. A
-                ' field shorter than 18 makes Right throw.
-                zeile = Microsoft.VisualBasic.Right(zeile, Len(zeile) - 18)
-                ' The 14-digit timestamp is appended with no separator.
-                zeile = zeile & Format(Now, "yyyyMMddHHmmss")
-                PrintLine(2, zeile)
-            End If
-        End While
-        FileClose(1)
-        FileClose(2)
+                ' The match is exact and case-sensitive. The document number is in the field read
+                ' right after this marker.
+                If zeile = "GROUP_FIELD_NAME:NRDOC00" Then
+                    Input(1, zeile)
+                    ' This drops the first 18 characters, so a 26-character field keeps its last 8. A
+                    ' field shorter than 18 makes Right throw.
+                    zeile = Microsoft.VisualBasic.Right(zeile, Len(zeile) - 18)
+                    ' The 14-digit timestamp is appended with no separator.
+                    zeile = zeile & Format(Now, "yyyyMMddHHmmss")
+                    PrintLine(2, zeile)
+                End If
+            End While
+        Finally
+            FileClose(1)
+            FileClose(2)
+        End Try
         FileOpen(1, Me.get_path(f) & "\return.txt", OpenMode.Output)
         PrintLine(1, "0")
         FileClose(1)
@@ -51,17 +54,20 @@ Partial Public Class Form1
         Dim zeile As String
         FileOpen(1, f, OpenMode.Input)
         FileOpen(2, Me.get_path(f) & "\blneu.sta", OpenMode.Output)
-        While Not EOF(1)
-            Input(1, zeile)
-            If zeile = "GROUP_FIELD_NAME:NRDOC00" Then
+        Try
+            While Not EOF(1)
                 Input(1, zeile)
-                zeile = Microsoft.VisualBasic.Right(zeile, Len(zeile) - 18)
-                zeile = zeile & Format(Now, "yyyyMMddHHmmss")
-                PrintLine(2, zeile)
-            End If
-        End While
-        FileClose(1)
-        FileClose(2)
+                If zeile = "GROUP_FIELD_NAME:NRDOC00" Then
+                    Input(1, zeile)
+                    zeile = Microsoft.VisualBasic.Right(zeile, Len(zeile) - 18)
+                    zeile = zeile & Format(Now, "yyyyMMddHHmmss")
+                    PrintLine(2, zeile)
+                End If
+            End While
+        Finally
+            FileClose(1)
+            FileClose(2)
+        End Try
         FileOpen(1, Me.get_path(f) & "\return.txt", OpenMode.Output)
         PrintLine(1, "0")
         FileClose(1)

@@ -32,6 +32,18 @@ public class EdkTesterTests : IDisposable
 
     private string Output() => File.ReadAllText(Path.Combine(data, "tmpedk.edk"));
 
+    // Runs action while each modal dialog it opens is closed; gives the number closed.
+    private static int Closing(Action action)
+    {
+        int closed = 0;
+        var t = new System.Windows.Forms.Timer { Interval = 50 };
+        t.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => { closed++; f.Close(); });
+        t.Start();
+        action();
+        t.Dispose();
+        return closed;
+    }
+
     [Fact]
     public void StartWritesTheTemplateWithPlaceholdersReplacedAndHandsItToTheTestExe()
     {
@@ -40,6 +52,9 @@ public class EdkTesterTests : IDisposable
         System.Diagnostics.Process.Start("chmod", "+x " + exe).WaitForExit();
         var frm = Open("EXE-Datei:" + exe + "\r\nPartnernr:12345678\r\nBerater:tg0815\r\n");
         Assert.True(frm.RadioButton2.Checked);
+        // Neither a template chosen nor an EDK file typed: a message, and nothing written or started.
+        Assert.Equal(1, Closing(frm.Button2.PerformClick));
+        Assert.False(File.Exists(Path.Combine(data, "tmpedk.edk")));
         frm.ListBox1.SelectedIndex = 0;
         frm.Button2.PerformClick();
         var expected = "<edk><PartnerNr>12345678</PartnerNr><creatorTg>tg0815</creatorTg></edk>" + Environment.NewLine;
@@ -56,11 +71,7 @@ public class EdkTesterTests : IDisposable
         var frm = Open(@"EXE-Datei:C:\Programme\EDOKA\edoka.exe" + "\r\n");
         Assert.Equal(@"C:\Programme\EDOKA\edoka.exe", frm.TextBox1.Text);
         Assert.True(frm.RadioButton2.Checked);
-        var t = new System.Windows.Forms.Timer { Interval = 50 };
-        t.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => f.Modal).ToList().ForEach(f => f.Close());
-        t.Start();
-        frm.Button1.PerformClick();
-        t.Dispose();
+        Closing(frm.Button1.PerformClick);
         Assert.Equal(@"C:\Programme\EDOKA\edoka.exe", frm.TextBox1.Text);
         frm.Close();
     }

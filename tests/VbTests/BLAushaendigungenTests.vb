@@ -5,16 +5,22 @@ Imports NPOI.SS.UserModel
 Public Class BLAushaendigungenTests
     Private Shared ReadOnly ExportDir As String = "h:/tssettings"
 
-    ' "Daten aufbereiten" as the user clicks it; the rows arrive from the program's background thread.
+    ' "Daten aufbereiten" as the user clicks it; the rows arrive from the program's background thread,
+    ' which may touch no window itself.
     Private Shared Function Aufbereiten() As BLAushaendigungen.Form1
         Dim frm As New BLAushaendigungen.Form1
         frm.Show()
-        frm.ToolStripButton2.PerformClick()
-        Dim until = Now.AddSeconds(30)
-        While frm.DokList.DataSource Is Nothing OrElse Application.OpenForms.OfType(Of BLAushaendigungen.frmFortschritt).Any()
-            Assert.True(Now < until, "no data")
-            Pump()
-        End While
+        Control.CheckForIllegalCrossThreadCalls = True
+        Try
+            frm.ToolStripButton2.PerformClick()
+            Dim until = Now.AddSeconds(30)
+            While frm.DokList.DataSource Is Nothing OrElse Application.OpenForms.OfType(Of BLAushaendigungen.frmFortschritt).Any()
+                Assert.True(Now < until, "no data")
+                Pump()
+            End While
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
         Return frm
     End Function
 

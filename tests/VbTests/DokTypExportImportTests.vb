@@ -44,6 +44,12 @@ Public Class DokTypExportImportTests
         Assert.Contains("Der Dokumenttyp ist bereits vorhanden: 90901 zzDokTyp Export", shown)
         Assert.Equal(1L, Db("select count(*) from dokumenttyp where bezeichnung = 'zzDokTyp Export'"))
         Assert.Equal(90950, Db("select keywert from key_tabelle where tabelle = 'dokumenttyp'"))
+        ' A name too long for this database: its message, then the import is reported as failed.
+        File.WriteAllText(Datei, File.ReadAllText(Datei).Replace("zzDokTyp Export", New String("z"c, 300)))
+        shown = Dialogs.Answering(Sub() frm.ImportierenToolStripMenuItem.PerformClick())
+        Assert.Equal(2, shown.Count)
+        Assert.Contains("varying(255)", shown(0))
+        Assert.Equal("Der Dokumenttyp konnte nicht importiert werden.", shown(1))
         frm.MdiParent.Close()
     End Sub
 
