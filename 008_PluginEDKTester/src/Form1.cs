@@ -139,7 +139,15 @@ namespace Plugin_EDKTester
 
             // The temp file must already have been written by Replace_Text, because the process
             // opens it by path.
-            p.Start();
+            try
+            {
+                p.Start();
+            }
+            catch (Exception ex)
+            {
+                // No program for the file, or the test version's exe is missing.
+                Interaction.MsgBox(ex.Message);
+            }
         }
 
         private void ListBox1_DoubleClick(object sender, EventArgs e)

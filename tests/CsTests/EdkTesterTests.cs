@@ -62,6 +62,9 @@ public class EdkTesterTests : IDisposable
         var seen = Path.Combine(data, "seen");
         for (int i = 0; i < 50 && !File.Exists(seen); i++) Thread.Sleep(100);
         Assert.Equal(Path.Combine(data, "tmpedk.edk") + "\n", File.ReadAllText(seen));
+        // A test version that is not there: a message, and the window stays.
+        frm.TextBox1.Text = Path.Combine(data, "missing.exe");
+        Assert.Equal(1, Closing(frm.Button2.PerformClick));
         frm.Close();
     }
 
