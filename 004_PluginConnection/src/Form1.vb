@@ -9,10 +9,10 @@ Public Class Form1
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         db.Get_data()
-        ' Daten für Grid zuweisen
-        C1Daten.DataSource = db.dsdaten.Tables(0)
-        C1Daten.DataMember = db.dsdaten.Tables(0).TableName
         Try
+            ' Daten für Grid zuweisen; a failed load has shown its message and leaves no table.
+            C1Daten.DataSource = db.dsdaten.Tables(0)
+            C1Daten.DataMember = db.dsdaten.Tables(0).TableName
         Catch : End Try
     End Sub
 

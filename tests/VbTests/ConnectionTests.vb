@@ -40,7 +40,7 @@ Public Class ConnectionTests
     End Sub
 
     <Fact>
-    Public Sub ARefusedChangeShowsTheDatabasesMessage()
+    Public Sub ARefusedChangeOrLoadShowsTheDatabasesMessage()
         Db("delete from dbconnection_umleitung; insert into dbconnection_umleitung (quelle) values ('alt')")
         Dim frm = Open()
         Dim rows = CType(frm.BindingContext(frm.C1Daten.DataSource), CurrencyManager)
@@ -52,5 +52,21 @@ Public Class ConnectionTests
         Assert.Contains("character varying(255)", shown.Single())
         Assert.Equal(1L, Db("select count(*) from dbconnection_umleitung"))
         frm.MdiParent.Close()
+
+        ' A table that cannot be read: its message, and the window opens empty, with no error left to the host.
+        Dim unhandled As Exception = Nothing
+        Dim handler As Threading.ThreadExceptionEventHandler = Sub(o, e) unhandled = e.Exception
+        AddHandler Application.ThreadException, handler
+        Db("alter table dbconnection_umleitung rename to dbconnection_weg")
+        Try
+            shown = Dialogs.Answering(Sub() frm = Open())
+            Assert.StartsWith("Felher: ", shown.Single())
+            Assert.Null(unhandled)
+            Assert.Null(frm.C1Daten.DataSource)
+            frm.MdiParent.Close()
+        Finally
+            Db("alter table dbconnection_weg rename to dbconnection_umleitung")
+            RemoveHandler Application.ThreadException, handler
+        End Try
     End Sub
 End Class
