@@ -117,35 +117,27 @@ namespace Plugin_EDKTester
             try
             {
                 Replace_Text();
-            }
-            catch (Exception ex)
-            {
-                // No template chosen and no EDK file typed, or the file cannot be read.
-                Interaction.MsgBox(ex.Message);
-                return;
-            }
-            var p = new System.Diagnostics.Process();
-            // The standard version runs the .edk file by association; the test version gets the
-            // file as a command-line argument.
-            if (RadioButton1.Checked)
-            {
-                p.StartInfo.FileName = Globals.Applicationdata + @"\tmpedk.edk";
-            }
-            else
-            {
-                p.StartInfo.FileName = TextBox1.Text;
-                p.StartInfo.Arguments = Globals.Applicationdata + @"\tmpedk.edk";
-            }
+                var p = new System.Diagnostics.Process();
+                // The standard version runs the .edk file by association; the test version gets the
+                // file as a command-line argument.
+                if (RadioButton1.Checked)
+                {
+                    p.StartInfo.FileName = Globals.Applicationdata + @"\tmpedk.edk";
+                }
+                else
+                {
+                    p.StartInfo.FileName = TextBox1.Text;
+                    p.StartInfo.Arguments = Globals.Applicationdata + @"\tmpedk.edk";
+                }
 
-            // The temp file must already have been written by Replace_Text, because the process
-            // opens it by path.
-            try
-            {
+                // The temp file must already have been written by Replace_Text, because the process
+                // opens it by path.
                 p.Start();
             }
             catch (Exception ex)
             {
-                // No program for the file, or the test version's exe is missing.
+                // No template chosen and no EDK file typed, an unreadable file, or no program to
+                // start it with; nothing is started then.
                 Interaction.MsgBox(ex.Message);
             }
         }
