@@ -15,7 +15,7 @@ namespace ARSDDE
         static string ARS_System = null;
         static string ARS_User = null;
         static string ARS_Password = null;
-        static string ARS_Foler = null;
+        static string ARS_Folder = null;
         static string ARS_DocID = null;
         static string ARS_Datum = null;
         static string ARS_Type = null;
@@ -45,7 +45,7 @@ namespace ARSDDE
                 Debug_Print(string.Format("ARS_System: {0}", ARS_System));
                 Debug_Print(string.Format("ARS_User: {0}", ARS_User));
                 Debug_Print(string.Format("ARS_Password: {0}", "********"));
-                Debug_Print(string.Format("ARS_Folder: {0}", ARS_Foler));
+                Debug_Print(string.Format("ARS_Folder: {0}", ARS_Folder));
                 Debug_Print(string.Format("ARS_DocID: {0}", ARS_DocID));
                 Debug_Print(string.Format("ARS_Datum: {0}", ARS_Datum));
                 Debug_Print(string.Format("ARS_Typ: {0}", ARS_Type));
@@ -103,7 +103,7 @@ namespace ARSDDE
 
         static void Call_OnDemand(string arg)
         {
-            switch (arg.ToString())
+            switch (arg)
             {
 
                 case "Start":
@@ -136,8 +136,8 @@ namespace ARSDDE
                         
                     break;
                 case "Open_Folder":
-                    Debug_Print(string.Format("OPEN_FOLDER /F {0} /S /C /R /D", ARS_Foler)); 
-                    Client.ExecuteCommand(string.Format("OPEN_FOLDER /F {0} /S /C /R /D", ARS_Foler));
+                    Debug_Print(string.Format("OPEN_FOLDER /F {0} /S /C /R /D", ARS_Folder)); 
+                    Client.ExecuteCommand(string.Format("OPEN_FOLDER /F {0} /S /C /R /D", ARS_Folder));
                     
                     break;
 
@@ -155,7 +155,7 @@ namespace ARSDDE
                 case "Set_FieldData":
                     // The match is exact and case-sensitive against the /f value, whose tokens are
                     // rejoined with single spaces.
-                    switch (ARS_Foler)
+                    switch (ARS_Folder)
                     {
                         case "WELVITIX Kundenoutput AGI-OMS für EDOKA User":
                             Debug_Print("WELVITIX Kundenoutput AGI-OMS für EDOKA User");
@@ -207,24 +207,24 @@ namespace ARSDDE
         /// </summary>
         static string FormatDate(string datum)
         {
-            string Jahr = null;
             string Tag = null;
-            string Monat = datum.Substring(datum.Length-2);
+            string Monat = null;
+            string Jahr = datum.Substring(datum.Length-2);
             
-            Tag = datum.Substring(3, 2);
-            Jahr = datum.Substring(0, 2);
+            Monat = datum.Substring(3, 2);
+            Tag = datum.Substring(0, 2);
             
-            if (Jahr.Length < 2)
-            {
-                Jahr = "0" + Jahr;
-            }
-
             if (Tag.Length < 2)
             {
                 Tag = "0" + Tag;
             }
+
+            if (Monat.Length < 2)
+            {
+                Monat = "0" + Monat;
+            }
             
-            return (Jahr + "." + Tag + "." + Monat);
+            return (Tag + "." + Monat + "." + Jahr);
     }
 
         /// <summary>
@@ -239,8 +239,8 @@ namespace ARSDDE
                 try
                 {
                 // Masks the token that follows /P so the password never reaches the log.
-                Debug_Print(i > 0 && args[i - 1] == "/P" ? "********" : args[i].ToString());
-                switch (args[i].ToString())
+                Debug_Print(i > 0 && args[i - 1] == "/P" ? "********" : args[i]);
+                switch (args[i])
                 {
 
                     case "/c":
@@ -288,7 +288,7 @@ namespace ARSDDE
                                 strAppFolder = strAppFolder   + " " + args[f];
                                 f = f + 1;
                             }
-                        ARS_Foler = strAppFolder.Trim();
+                        ARS_Folder = strAppFolder.Trim();
                         break;
                     case "/d":
                         ARS_DocID = args[i + 1];

@@ -8,6 +8,6 @@ internal static class Extensions
     public static void ExecuteCommand(this DdeClient client, string command)
     {
         // Sends the command as a DDE request with a 5000 ms timeout; the reply is discarded.
-        string result = client.Request(command, 5000);
+        client.Request(command, 5000);
     }
 }
