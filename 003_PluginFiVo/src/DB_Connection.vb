@@ -3,9 +3,9 @@ Imports System.Data.SqlTypes
 
 
 ''' <summary>
-''' Adds no members of its own; all behaviour comes from clsConnection2.
+''' Adds no members of its own; all behaviour comes from clsConnection.
 ''' </summary>
 Public Class DB_Connection
-    Inherits clsConnection2
+    Inherits clsConnection
 
 End Class

@@ -1,7 +1,7 @@
 Module Globals
     Public conn As New edokadb.clsConnectionProvider
     ''' <summary>
-    ''' Set by clsConnection2 from the "EDOKA" entry of the host's App.config.
+    ''' Set by clsConnection from the "EDOKA" entry of the host's App.config.
     ''' </summary>
     Public sConnectionstring As String
     ''' <summary>

@@ -13,7 +13,7 @@ Public Class WordLib
     WithEvents WordWatch As New ApplicationFileWatcher
     Dim dokudata As New clsMyDokumentDaten
     Dim Dokumentdaten As DataTable
-    Dim DokumenTtyp As New clsDokumenttyp
+    Dim Dokumenttyp As New clsDokumenttyp
     Dim Office_Vorlage As New clsOffice_vorlage
     Dim isactiv As Boolean
     Dim Dokument_To_Create As String
@@ -226,7 +226,7 @@ Public Class WordLib
         Dim dm As DocMgmt = New DocMgmt()
 
         If dm.Get_From_DB(dokumentid, fname, "") = False Then
-            Dim Result As MsgBoxResult = MsgBox("Dokument kann nicht geladen werden.", MsgBoxStyle.Exclamation)
+            MsgBox("Dokument kann nicht geladen werden.", MsgBoxStyle.Exclamation)
             dm = Nothing
             Exit Sub
         End If
@@ -237,7 +237,6 @@ Public Class WordLib
         System.Threading.Thread.Sleep(400)
 
         System.Threading.Thread.Sleep(400)
-        Dokumentfilename = fname
         DokumentName = fname
         System.Diagnostics.Process.Start(Dokumentfilename)
         Control_Word()
@@ -261,16 +260,12 @@ Public Class WordLib
             WordWatch.Filename = DokumentName
             Errormessage = "132"
             Word_Active = True
-            Try
-            Catch
-
-            End Try
 
             WordWatch.ApplicationType = ApplicationFileWatcher.appType.Word
             WordWatch.Start()
             Errormessage = "133"
             Try
-                Dim hWWindow As Integer = Win32API.FindWindow(Nothing, WordWatch.WindowName)
+                Win32API.FindWindow(Nothing, WordWatch.WindowName)
             Catch
 
             End Try
@@ -311,11 +306,8 @@ Public Class WordLib
             Errormessage = "135"
             Func_DateTime = File.GetLastWriteTime(Dokumentfilename)
 
-            Dim res = Func_DateTime.ToString()
-            Dim res1 = Save_DateTime.ToString()
-
-            Dim daydiff As Integer = DateDiff(DateInterval.Second, Save_DateTime, Func_DateTime)
-            If daydiff > 2 Or bldokument Then        'Dokument wurde verändert; war er an einem anderen Tag?
+            Dim seconddiff As Integer = DateDiff(DateInterval.Second, Save_DateTime, Func_DateTime)
+            If seconddiff > 2 Or bldokument Then        'Dokument wurde verändert (mehr als 2 Sekunden nach dem Öffnen gespeichert)
                 'Temp-Doc im Ablagesystem speichern
                 Save_Data()
             Else
@@ -351,7 +343,7 @@ Public Class WordLib
     Private Sub filechange(ByVal source As Object, ByVal e As FileSystemEventArgs)
         Errormessage = "141"
         If e.ChangeType = WatcherChangeTypes.Changed Then
-            Dim Result As MsgBoxResult = MsgBox(e.FullPath & " " & e.Name, MsgBoxStyle.OkOnly)
+            MsgBox(e.FullPath & " " & e.Name, MsgBoxStyle.OkOnly)
             Dokument_Saved = True
 
         End If
@@ -475,7 +467,7 @@ Public Class WordLib
 
                 Insert.ExecuteNonQuery()
             Catch ex1 As Exception
-                Dim Result As MsgBoxResult = MsgBox(ex1.Message)
+                MsgBox(ex1.Message)
                 Throw New Exception("Restore Coldindex - Delete::" & Insert.CommandText & "::Error occured." & ex1.Message, ex1)
             Finally
                 Insert.Connection.Close()
@@ -499,7 +491,7 @@ Public Class WordLib
 
                 Insert.ExecuteNonQuery()
             Catch ex As Exception
-                Dim Result As MsgBoxResult = MsgBox(ex.Message)
+                MsgBox(ex.Message)
                 Insert.Connection.Close()
                 Throw New Exception("Restore Coldindex::" & Insert.CommandText & "::Error occured." & ex.Message, ex)
             Finally
@@ -528,7 +520,7 @@ Public Class WordLib
 
             Insert.ExecuteNonQuery()
         Catch ex As Exception
-            Dim Result As MsgBoxResult = MsgBox(ex.Message)
+            MsgBox(ex.Message)
             Throw New Exception("Restore Coldindex - Delete::" & Insert.CommandText & "::Error occured." & ex.Message, ex)
         Finally
             Insert.Connection.Close()
@@ -540,12 +532,6 @@ Public Class WordLib
 
     Public Sub Office_Freigeben()
         Errormessage = "187"
-
-        Try
-
-        Catch
-
-        End Try
         Errormessage = "188"
 
     End Sub
