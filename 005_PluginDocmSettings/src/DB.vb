@@ -6,7 +6,7 @@ Public Class DB
     ''' dsDaten is filled by both type queries, and each clears it first, so only the last list
     ''' loaded remains.
     ''' </summary>
-    Public dsDaten, dsdaten1, dsdatendocm As New DataSet
+    Public dsDaten, dsdatenstatus, dsdatendocm As New DataSet
     Public dadaten, dadatendocm As SqlDataAdapter
     Private sql As String
 
@@ -41,16 +41,14 @@ Public Class DB
     Public Sub Get_Dokumentstatus(ByVal dokumenttypnr As Integer)
 
         Try
-            dsdaten1.Clear()
+            dsdatenstatus.Clear()
             sql = " SELECT dbo.dokumentstatus.dokumentstatusnr, dbo.status_bezeichnung.bezeichnung, dbo.dokumentstatus.statustyp, dbo.status_bezeichnung.status_bezeichnungnr "
             sql += " FROM dbo.dokumentstatus INNER JOIN  dbo.status_bezeichnung ON dbo.dokumentstatus.status_bezeichnungnr = dbo.status_bezeichnung.status_bezeichnungnr"
             sql = sql + " WHERE(dbo.dokumentstatus.aktiv=1 and  dbo.dokumentstatus.dokumenttypnr = " & dokumenttypnr.ToString & ") "
             ' Statuses are grouped by statustyp, and within each group ordered by reihenfolge.
             sql += " ORDER BY dbo.dokumentstatus.statustyp, dbo.dokumentstatus.reihenfolge"
             dadaten = New SqlDataAdapter(sql, sConnectionstring)
-            ' Callers must read this table under the name "DokumentStatsu", spelled exactly
-            ' so.
-            dadaten.Fill(dsdaten1, "DokumentStatsu")
+            dadaten.Fill(dsdatenstatus, "DokumentStatus")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try

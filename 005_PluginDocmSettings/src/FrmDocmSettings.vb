@@ -46,12 +46,12 @@ Public Class FrmDocmSettings
         ' The grids are bound anew to each load: Mono's grid does not follow a refilled table.
         dgStatus.DataSource = Nothing
         If typ Is Nothing Then
-            db.dsdaten1.Clear()
+            db.dsdatenstatus.Clear()
         Else
             db.Get_Dokumentstatus(CInt(typ("dokumenttypnr")))
         End If
-        If db.dsdaten1.Tables.Contains("DokumentStatsu") Then
-            dgStatus.DataSource = db.dsdaten1.Tables("DokumentStatsu")
+        If db.dsdatenstatus.Tables.Contains("DokumentStatus") Then
+            dgStatus.DataSource = db.dsdatenstatus.Tables("DokumentStatus")
             ' A status is shown by bezeichnung and statustyp; its numbers stay hidden.
             dgStatus.Columns("dokumentstatusnr").Visible = False
             dgStatus.Columns("status_bezeichnungnr").Visible = False
