@@ -67,13 +67,13 @@ Public Class DatabaseAccess
 
         End Try
     End Function
-    Public Function CheckDokType(ByVal Dokumenttpynr As Integer) As String
+    Public Function CheckDokType(ByVal Dokumenttypnr As Integer) As String
         Try
             dsDaten.Tables.Clear() ' so that Tables(0) below is the table filled here
             Dim SQLWfl As New SqlClient.SqlCommand
             Dim cnWfl As New SqlClient.SqlConnection
 
-            SQLWfl.CommandText = "Select dokumenttypnr, bezeichnung from dokumenttyp where dokumenttypnr=" & Dokumenttpynr.ToString
+            SQLWfl.CommandText = "Select dokumenttypnr, bezeichnung from dokumenttyp where dokumenttypnr=" & Dokumenttypnr.ToString
             SQLWfl.CommandType = CommandType.Text
             SQLWfl.Connection = cnWfl
             Try
@@ -99,14 +99,14 @@ Public Class DatabaseAccess
         End Try
     End Function
 
-    Public Function ChceckDokType(ByVal Dokumentypbezeichnung As String) As String
+    Public Function CheckDokType(ByVal Dokumenttypbezeichnung As String) As String
         Try
             dsDaten.Tables.Clear() ' so that Tables(0) below is the table filled here
             Dim SQLWfl As New SqlClient.SqlCommand
             Dim cnWfl As New SqlClient.SqlConnection
 
             SQLWfl.CommandText = "Select dokumenttypnr, bezeichnung from dokumenttyp where aktiv=1 and bezeichnung=@bezeichnung"
-            SQLWfl.Parameters.AddWithValue("@bezeichnung", If(Dokumentypbezeichnung, String.Empty))
+            SQLWfl.Parameters.AddWithValue("@bezeichnung", If(Dokumenttypbezeichnung, String.Empty))
             SQLWfl.CommandType = CommandType.Text
             SQLWfl.Connection = cnWfl
             Try

@@ -39,7 +39,7 @@ Public Class frmImportExport
         datei.ReadXml(OpenFileDialog1.FileName)
         Dim quelle As DataRow = datei.Tables(0).Rows(0)
         ' A type of the same name in this database refuses the import.
-        Dim vorhanden As String = db.ChceckDokType(quelle("bezeichnung").ToString)
+        Dim vorhanden As String = db.CheckDokType(quelle("bezeichnung").ToString)
         If vorhanden <> "" Then
             MsgBox("Der Dokumenttyp ist bereits vorhanden: " & vorhanden)
             Exit Sub
