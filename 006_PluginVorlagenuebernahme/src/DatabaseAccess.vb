@@ -50,7 +50,6 @@ Public Class DatabaseAccess
         Dim Conn As New SqlConnection(Connectionstring)
         SQLcmd.CommandText = "dbo.sp_vorlagenuebernahme"
         SQLcmd.CommandType = CommandType.StoredProcedure
-        Dim datTable As New DataTable
         ' This local adapter hides the dadaten field, but it still fills the shared dsdaten set.
         Dim dadaten As New System.Data.SqlClient.SqlDataAdapter(SQLcmd)
         SQLcmd.Connection = Conn
@@ -80,7 +79,6 @@ Public Class DatabaseAccess
             Conn.Close()
             SQLcmd.Dispose()
             dadaten.Dispose()
-            datTable.Dispose()
         End Try
     End Function
 End Class

@@ -20,7 +20,6 @@ Public Class Form1
         sqlCom.CommandText = "sp_check_mail_blversand"
         sqlCom.CommandType = CommandType.StoredProcedure
 
-        sqlCom.CommandType = CommandType.StoredProcedure
         Dim result As New DataTable
 
         Dim sqlDap As New SqlDataAdapter(sqlCom)
@@ -49,8 +48,7 @@ Public Class Form1
                                             f.Show()
                                             f.Refresh()
                                         End Sub))
-            Dim dt As New DataTable
-            dt = Generic_Select()
+            Dim dt As DataTable = Generic_Select()
             Me.Invoke(New MethodInvoker(Sub()
                                             DokList.DataSource = Nothing
                                             DokList.DataSource = dt
@@ -59,8 +57,6 @@ Public Class Form1
                                         End Sub))
         Catch ex As Exception
             MsgBox(ex.Message)
-        Finally
-
         End Try
 
     End Sub

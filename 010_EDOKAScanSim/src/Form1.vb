@@ -90,7 +90,6 @@ Partial Public Class Form1
     Private Sub SetEingangsarchiviert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetEingangsarchiviert.Click
         Dim cmd As New SqlCommand
         Dim dbConnection As New EDOKA.DB_Connection
-        Dim da As New SqlDataAdapter(cmd)
 
         cmd.CommandText = "dbo.sp_edex_test_scan"
         cmd.CommandType = CommandType.StoredProcedure
@@ -111,7 +110,6 @@ Partial Public Class Form1
             ' This also runs after failures, which the Catch hides from the user.
             cmd.Connection.Close()
             cmd.Dispose()
-            da.Dispose()
         End Try
     End Sub
 
