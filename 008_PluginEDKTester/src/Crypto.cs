@@ -18,16 +18,13 @@ namespace Plugin_EDKTester
             strPwd = Strings.UCase(strPwd);
             if (Strings.Len(strPwd) != 0)
             {
-                int count = Strings.Len(strText);
-                int i;
-                var loopTo = count;
-                for (i = 1; i <= loopTo; i++)
+                for (int i = 1; i <= Strings.Len(strText); i++)
                 {
                     intAsc = Strings.Asc(Strings.Mid(strText, i, 1));
                     // The key index starts at the second password character: i % len + 1 with len
                     // 3 gives 2, 3, 1, ….
                     intAsc = intAsc + Strings.Asc(Strings.Mid(strPwd, i % Strings.Len(strPwd) + 1, 1));
-                    encryptedText += Conversions.ToString(Strings.Chr(intAsc & 0xFF));
+                    encryptedText += Strings.Chr(intAsc & 0xFF);
                 }
             }
             else
@@ -45,26 +42,23 @@ namespace Plugin_EDKTester
         public static object DecryptText(string strText, string strPwd)
         {
             int intAsc;
-            string encryptedText = default;
+            string decryptedText = default;
             strPwd = Strings.UCase(strPwd);
             if (Strings.Len(strPwd) != 0)
             {
-                int count = Strings.Len(strText);
-                int i;
-                var loopTo = count;
-                for (i = 1; i <= loopTo; i++)
+                for (int i = 1; i <= Strings.Len(strText); i++)
                 {
                     intAsc = Strings.Asc(Strings.Mid(strText, i, 1));
                     intAsc = intAsc - Strings.Asc(Strings.Mid(strPwd, i % Strings.Len(strPwd) + 1, 1));
-                    encryptedText += Conversions.ToString(Strings.Chr(intAsc & 0xFF));
+                    decryptedText += Strings.Chr(intAsc & 0xFF);
                 }
             }
             else
             {
-                encryptedText = strText;
+                decryptedText = strText;
             }
 
-            return encryptedText;
+            return decryptedText;
         }
     }
 }

@@ -1,4 +1,3 @@
-using Plugin_EDKTester;
 using System.Windows.Forms;
 using PluginContracts;
 
@@ -13,11 +12,10 @@ namespace Plugin_EDKTester
         public object Show(string CurrentUser, string Connectionstring, object Parentform)
         {
             // CurrentUser and Connectionstring are not passed on to the form.
-            object Functions = default;
             var frm = new Form1();
             frm.MdiParent = (Form)Parentform;
             frm.Show();
-            return Functions;
+            return null;
         }
 
         public string Name

@@ -1,13 +1,9 @@
 using Microsoft.VisualBasic;
 
 using System;
-using Microsoft.VisualBasic.CompilerServices;
-
-using System.Runtime.CompilerServices;
 
 namespace Plugin_EDKTester
 {
-    [DesignerGenerated()]
     public partial class Form1 : System.Windows.Forms.Form
     {
         private void Button1_Click(object sender, EventArgs e)
@@ -15,7 +11,7 @@ namespace Plugin_EDKTester
             OpenFileDialog1.FileName = "";
             OpenFileDialog1.Filter = "Exe-Dateien (*.exe)|*.exe|Alle Dateien (*.*)|*.*";
             OpenFileDialog1.ShowDialog();
-            if (Operators.CompareString(OpenFileDialog1.FileName, "", false) != 0)
+            if (OpenFileDialog1.FileName != "")
                 TextBox1.Text = OpenFileDialog1.FileName;
         }
 
@@ -38,7 +34,6 @@ namespace Plugin_EDKTester
             }
         }
 
-        [MethodImpl(MethodImplOptions.NoInlining | MethodImplOptions.NoOptimization)]
         private void Form1_Load(object sender, EventArgs e)
         {
             string templine = default;
@@ -46,7 +41,7 @@ namespace Plugin_EDKTester
             // temp file live in.
             Microsoft.VisualBasic.FileSystem.FileOpen(1, Globals.Paramdatei, OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1);
             Microsoft.VisualBasic.FileSystem.Input(1, ref Globals.Applicationdata);
-            Microsoft.VisualBasic.FileSystem.FileClose(new int[] { 1 });
+            Microsoft.VisualBasic.FileSystem.FileClose(1);
             ListBox1.Items.Clear();
             ListBox2.Items.Clear();
             Microsoft.VisualBasic.FileSystem.FileOpen(1, Globals.Applicationdata + @"\Params.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1);
@@ -54,7 +49,7 @@ namespace Plugin_EDKTester
             {
                 Microsoft.VisualBasic.FileSystem.Input(1, ref templine);
                 // Only the first colon separates key and value, so a drive path stays whole.
-                string[] splittedline = templine.Split(new char[] { Conversions.ToChar(":") }, 2);
+                string[] splittedline = templine.Split(new char[] { ':' }, 2);
                 switch (splittedline[0])
                 {
                     case "EXE-Datei":
@@ -62,7 +57,7 @@ namespace Plugin_EDKTester
                             TextBox1.Text = splittedline[1];
                             // A non-empty executable path switches the form into test-version mode
                             // on load.
-                            if (Operators.CompareString(TextBox1.Text, "", false) != 0)
+                            if (TextBox1.Text != "")
                             {
                                 RadioButton2.Checked = true;
                                 RadioButton1.Checked = false;
@@ -85,7 +80,7 @@ namespace Plugin_EDKTester
                 }
             }
 
-            Microsoft.VisualBasic.FileSystem.FileClose(new int[] { 1 });
+            Microsoft.VisualBasic.FileSystem.FileClose(1);
             OpenFileDialog1.Filter = "Exe-Dateien (*.exe)|*.exe|Alle Dateien (*.*)|*.*";
             Microsoft.VisualBasic.FileSystem.FileOpen(1, Globals.Applicationdata + @"\edkdateien.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1);
             while (!Microsoft.VisualBasic.FileSystem.EOF(1))
@@ -93,14 +88,14 @@ namespace Plugin_EDKTester
                 Microsoft.VisualBasic.FileSystem.Input(1, ref templine);
                 // Each line is "name;path"; a line without a semicolon is skipped, so ListBox1 and
                 // ListBox2 stay index-aligned.
-                string[] strsplitted = templine.Split(Conversions.ToChar(";"));
+                string[] strsplitted = templine.Split(';');
                 if (strsplitted.Length < 2)
                     continue;
                 ListBox1.Items.Add(strsplitted[0]);
                 ListBox2.Items.Add(strsplitted[1]);
             }
 
-            Microsoft.VisualBasic.FileSystem.FileClose(new int[] { 1 });
+            Microsoft.VisualBasic.FileSystem.FileClose(1);
         }
 
         /// <summary>
@@ -145,7 +140,7 @@ namespace Plugin_EDKTester
         private void ListBox1_DoubleClick(object sender, EventArgs e)
         {
             ListBox2.SelectedIndex = ListBox1.SelectedIndex;
-            Button2_Click(RuntimeHelpers.GetObjectValue(sender), e);
+            Button2_Click(sender, e);
         }
 
         /// <summary>
@@ -156,26 +151,26 @@ namespace Plugin_EDKTester
         {
             System.IO.StreamReader sr;
             string fileContent;
-            if (Operators.CompareString(Strings.Trim(txtedkdatei.Text), "", false) != 0)
+            if (Strings.Trim(txtedkdatei.Text) != "")
             {
                 sr = System.IO.File.OpenText(txtedkdatei.Text);
             }
             else
             {
-                sr = System.IO.File.OpenText(Conversions.ToString(ListBox2.SelectedItem));
+                sr = System.IO.File.OpenText((string)ListBox2.SelectedItem);
             }
 
             System.IO.StreamWriter sw;
             fileContent = sr.ReadToEnd();
             sr.Close();
-            if (Operators.CompareString(TextBox2.Text, "", false) != 0)
+            if (TextBox2.Text != "")
             {
                 // Only the exact placeholder, with eight question marks, is replaced; other
                 // contents of the tag stay as they are.
                 fileContent = fileContent.Replace("<PartnerNr>????????</PartnerNr>", "<PartnerNr>" + Strings.Trim(TextBox2.Text) + "</PartnerNr>");
             }
 
-            if (Operators.CompareString(TextBox3.Text, "", false) != 0)
+            if (TextBox3.Text != "")
             {
                 // The creator placeholder has six question marks and must match exactly.
                 fileContent = fileContent.Replace("<creatorTg>??????</creatorTg>", "<creatorTg>" + Strings.Trim(TextBox3.Text) + "</creatorTg>");
@@ -194,7 +189,7 @@ namespace Plugin_EDKTester
             OpenFileDialog1.Filter = "EDK-Dateien|*.edk|Alle Dateien (*.*)|*.*";
             OpenFileDialog1.FilterIndex = 1;
             OpenFileDialog1.ShowDialog();
-            if (Operators.CompareString(OpenFileDialog1.FileName, "", false) != 0)
+            if (OpenFileDialog1.FileName != "")
                 txtedkdatei.Text = OpenFileDialog1.FileName;
         }
     }
