@@ -5,7 +5,6 @@ Imports System.Security.Principal
 Public Class frmMain1
     Dim plugins As ICollection(Of IPlugin) = New List(Of IPlugin)
     Dim _Plugins As Dictionary(Of String, IPlugin)
-    Dim users As New DataSet
     Private userrechte As Integer
     Dim onload As Boolean = True
     Dim tmi As New ToolStripMenuItem
@@ -69,8 +68,7 @@ Public Class frmMain1
         For Each plugin As IPlugin In plugins
             _Plugins.Add(plugin.Name, plugin)
             lstPlugins.Items.Add(plugin.Name)
-            Dim tm As New ToolStripMenuItem
-            tm = tmi.DropDown.Items.Add(plugin.Name)
+            Dim tm As ToolStripMenuItem = tmi.DropDown.Items.Add(plugin.Name)
             AddHandler tm.Click, AddressOf Erweiterungen_Click
         Next
         If lstPlugins.Items.Count > 0 Then
@@ -78,7 +76,7 @@ Public Class frmMain1
         End If
     End Sub
 
-    Function Erweiterungen_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Sub Erweiterungen_Click(ByVal sender As Object, ByVal e As EventArgs)
         Cursor = Cursors.WaitCursor
         Dim tm As ToolStripMenuItem = sender
         If _Plugins.ContainsKey(tm.Text) Then
@@ -87,7 +85,7 @@ Public Class frmMain1
         End If
         Cursor = Cursors.Default
 
-    End Function
+    End Sub
     Private Sub BeendenToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BeendenToolStripMenuItem.Click
         Me.Close()
     End Sub
@@ -120,7 +118,7 @@ Public Class frmMain1
     End Function
 
     Public Sub create_usertable(ByVal username As String)
-        'erzeugt eine Datei mit der angegebenod
+        'erzeugt die Benutzerdatei mit dem angegebenen Benutzer als Administrator
         Dim tmp As New DataSet
         tmp.Tables.Add("Users")
         tmp.Tables(0).Columns.Add("TGNummer")
