@@ -21,16 +21,15 @@ Public Class Form1
         sqlCom.CommandType = CommandType.StoredProcedure
 
         Dim result As New DataTable
+        Generic_Select = result
 
         Dim sqlDap As New SqlDataAdapter(sqlCom)
         Try
 
             sqlDap.Fill(result)
-            Generic_Select = result
 
         Catch ex As Exception
             MsgBox(ex.Message)
-            Generic_Select = result
 
         Finally
             sqlCom.Dispose()
