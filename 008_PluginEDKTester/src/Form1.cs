@@ -81,7 +81,6 @@ namespace Plugin_EDKTester
             }
 
             Microsoft.VisualBasic.FileSystem.FileClose(1);
-            OpenFileDialog1.Filter = "Exe-Dateien (*.exe)|*.exe|Alle Dateien (*.*)|*.*";
             Microsoft.VisualBasic.FileSystem.FileOpen(1, Globals.Applicationdata + @"\edkdateien.txt", OpenMode.Input, OpenAccess.Default, OpenShare.Default, -1);
             while (!Microsoft.VisualBasic.FileSystem.EOF(1))
             {
